@@ -1,0 +1,28 @@
+Public Class Student
+    Inherits System.Web.UI.Page
+
+#Region " Web 窗体设计器生成的代码 "
+
+    '该调用是 Web 窗体设计器所必需的。
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+    '注意: 以下占位符声明是 Web 窗体设计器所必需的。
+    '不要删除或移动它。
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        '对此节点一开始的代码使用下列代码进行初始化 WEB 窗体设计器。
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        '在此处放置初始化页的用户代码
+    End Sub
+
+End Class

@@ -1,0 +1,32 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class TeacherCxjgDisplay
+
+	'''<summary>
+	'''LiteralScript 控件。
+	'''</summary>
+	'''<remarks>
+	'''自动生成的字段。
+	'''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+	'''</remarks>
+	Protected WithEvents LiteralScript As Global.System.Web.UI.WebControls.Literal
+
+	'''<summary>
+	'''DataArtList 控件。
+	'''</summary>
+	'''<remarks>
+	'''自动生成的字段。
+	'''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+	'''</remarks>
+	Protected WithEvents DataArtList As Global.System.Web.UI.WebControls.DataGrid
+
+	'''<summary>
+	'''GDIChartImages 控件。
+	'''</summary>
+	'''<remarks>
+	'''自动生成的字段。
+	'''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+	'''</remarks>
+	Protected WithEvents GDIChartImages As Global.PriteTec.GDIChart
+End Class

@@ -1,0 +1,155 @@
+Partial Public Class report_Exam
+
+    '''<summary>
+    '''LitTitle 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LitTitle As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LiteralFY 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LiteralFY As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''DataArtList 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DataArtList As Global.System.Web.UI.WebControls.DataGrid
+
+    '''<summary>
+    '''LitFc 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LitFc As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''TextBox1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TextBox1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''BtnSearch 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnSearch As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''LiteralScript 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LiteralScript As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''BtnSearchyx 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnSearchyx As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''BtnSearchxx 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnSearchxx As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''TxtKeyWord 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TxtKeyWord As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''TxtSql 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TxtSql As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DrpSearch 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpSearch As Global.System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DrpType 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpType As Global.System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''LSelectAll 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LSelectAll As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LnkBAdd 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBAdd As Global.System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''LnkBModify 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBModify As Global.System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''LnkBDelete 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBDelete As Global.System.Web.UI.WebControls.LinkButton
+End Class

@@ -1,0 +1,29 @@
+Partial Public Class report_ExamInfo
+
+    '''<summary>
+    '''LiteralFY 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LiteralFY As Global.System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LinkButton 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LinkButton As Global.System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''DataListInfo 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DataListInfo As Global.System.Web.UI.WebControls.DataList
+End Class

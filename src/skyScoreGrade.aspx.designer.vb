@@ -1,0 +1,195 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Public Class ScoreAdmin_HeightSearch
+
+    '''<summary>
+    '''LitTitle 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LitTitle As System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LiteralFY 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LiteralFY As System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LitFc 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LitFc As System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''TextBox1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TextBox1 As System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''BtnSearch 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnSearch As System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''BtnDel 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnDel As System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''LiteralScript 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LiteralScript As System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''BtnSearchyx 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents BtnSearchyx As System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''TxtKeyWord 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TxtKeyWord As System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''TxtSql 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents TxtSql As System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DrpSearch 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpSearch As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DrpType 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpType As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DrpBj 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpBj As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DrpSkyCourse 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpSkyCourse As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''LSelectAll 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LSelectAll As System.Web.UI.WebControls.Literal
+
+    '''<summary>
+    '''LnkBAdd 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBAdd As System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''LnkBModify 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBModify As System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''LnkBDelete 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents LnkBDelete As System.Web.UI.WebControls.LinkButton
+
+    '''<summary>
+    '''DropTerm 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DropTerm As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DrpOpration 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DrpOpration As System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DataArtList 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成的字段。
+    '''若要进行修改，请将字段声明从设计器文件移到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents DataArtList As System.Web.UI.WebControls.DataGrid
+End Class
