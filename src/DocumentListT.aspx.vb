@@ -31,7 +31,7 @@ Public Class DocumentListT
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置初始化页的用户代码
         If Page.IsPostBack = False Then
-            RaldanoUserJWCLogin()
+            SkyUserJWCLogin()
         End If
 
         Session("MeOpenDir1") = Server.MapPath("/") '获取本地根目录的实际路径
@@ -278,7 +278,7 @@ Public Class DocumentListT
             Exit Sub
         End If
         Directory.CreateDirectory(dirpath)
-        RaldanoLogInfo("建立目录", "目录:" & logicdir.ToString)
+        SkyLogInfo("建立目录", "目录:" & logicdir.ToString)
         Literal1.Text = "<script language='javascript'>gorefresh();</script>"
     End Sub
 
@@ -295,7 +295,7 @@ Public Class DocumentListT
         End If
         If Directory.Exists(dirpath) Then
             Directory.Delete(dirpath, True)
-            RaldanoLogInfo("删除目录", "目录:" & tmppath.ToString)
+            SkyLogInfo("删除目录", "目录:" & tmppath.ToString)
             Literal1.Text = "<script language='javascript'>gorefresh();</script>"
         End If
 

@@ -233,7 +233,7 @@ Public Class ExamSaveFormInfo
             LiteralScore.Text = TotalScore.ToString.ToString
             ' Seconds between the posted start time and now. For example, a start at 10:00:00 and
             ' a submit at 10:25:30 gives 1530.
-            Dim TimeInfo As Long = DateDiff(DateInterval.Second, DataInfoT, Now)
+            Dim TimeInfo As Long = DateDiff(DateInterval.Second, CDate(DataInfoT), Now)
             TSysInfoT = TimeInfo.ToString
             LiteralTime.Text = TSysInfoT
             LiteralTrueP.Text = SkyGetPInfo(TempTrueNum, TrueP, "#00FF00")

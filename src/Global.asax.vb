@@ -47,6 +47,18 @@ Partial Public Class [Global]
     Public Sub Application_BeginRequest(ByVal sender As Object, ByVal e As System.EventArgs)
 
         ' 在每个请求开始时引发
+        ' The site names its pages and folders in any case, as IIS allowed: on a case-sensitive
+        ' file system, send the request to the file whose path matches it ignoring case.
+        If IO.File.Exists(Request.PhysicalPath) OrElse IO.Directory.Exists(Request.PhysicalPath) Then Exit Sub
+        Dim Found As String = Request.PhysicalApplicationPath
+        Dim Url As String = "~"
+        For Each Part As String In Request.AppRelativeCurrentExecutionFilePath.Substring(2).Split("/"c)
+            If Not IO.Directory.Exists(Found) Then Exit Sub
+            Found = IO.Directory.GetFileSystemEntries(Found).FirstOrDefault(Function(Entry) String.Equals(IO.Path.GetFileName(Entry), Part, StringComparison.OrdinalIgnoreCase))
+            If Found Is Nothing Then Exit Sub
+            Url = Url & "/" & IO.Path.GetFileName(Found)
+        Next
+        Context.RewritePath(Url, Request.PathInfo, Request.Url.Query.TrimStart("?"c))
     End Sub
 
     Public Sub Application_AuthenticateRequest(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -28,10 +28,10 @@ Partial Public Class Index1
     Private Sub RaldanoUserShowInfo()
         '检查是否为假冒注册
         Dim mysj As New DateTime
-        mysj = RaldanoSoftEndTime()
+        mysj = SkySoftEndTime
         ' Once the end time passes on the server clock, the notice becomes the whole response.
         If mysj < Now Then
-            Response.Write(RaldanoChinaNoRegInfo)
+            Response.Write(SkyChinaNoRegInfo)
             ' Response.End aborts the request here, so nothing below runs.
             Response.End()
             Exit Sub
@@ -44,14 +44,14 @@ Partial Public Class Index1
         mysm = "Select * From " & myTableName
 
         myDt = New DataTable
-        myDt = RaldanoDataCreateDT(mysm, myTableName)
+        myDt = SkyDataCreateDT(mysm, myTableName)
         ' Only the first Skyadmin row is used; with no rows the three literals stay empty.
         If myDt.Rows.Count <> 0 Then
-            Me.LiteralBQ.Text = RaldanoToolDBNull(myDt.Rows(0).Item("Sbanquan")) & RaldanoChinaLink
-            Me.LiteralIMG.Text = "<img src='" & RaldanoToolDBNull(myDt.Rows(0).Item("Stel")) & "' title='高校教务管理系统'>"
+            Me.LiteralBQ.Text = SkyToolDBNull(myDt.Rows(0).Item("Sbanquan")) & SkyChinaLink
+            Me.LiteralIMG.Text = "<img src='" & SkyToolDBNull(myDt.Rows(0).Item("Stel")) & "' title='高校教务管理系统'>"
 
-            Me.LiteralTitle.Text = RaldanoToolDBNull(myDt.Rows(0).Item("SchoolName")) & _
-            "" & RaldanoToolDBNull(myDt.Rows(0).Item("SLIc"))
+            Me.LiteralTitle.Text = SkyToolDBNull(myDt.Rows(0).Item("SchoolName")) & _
+            "" & SkyToolDBNull(myDt.Rows(0).Item("SLIc"))
         End If
 
         myDt.Dispose()

@@ -10,7 +10,7 @@ Imports System.Reflection
 Imports System.IO
 Imports System.Text
 
-Public Class SkyEduBase
+Public Class PriteTecSoft
     Inherits System.Web.UI.Page
 
     Public SkyCourseNum As Integer = 8
@@ -209,6 +209,7 @@ Public Class SkyEduBase
         SkyClassID = "SkyClass"
         SkyUserName = "SkyUserName"
         SkyDepartIDinfo = "SkyDepartIDinfo"
+        SkyTermIDInfo = "SkyTermIDInfo"
         SkyTermID = "SkyTerm"
         SkyTermName = "SkyTermName"
         SchoolName = "SchoolName"
@@ -572,6 +573,9 @@ Public Class SkyEduBase
         StrR = StrR + "</" & "script>"
         Return StrR
     End Function
+    Public Function SkyToolAlertMessageJS(ByVal SkyJS As String) As String
+        Return "<script Language=""JavaScript"">" & SkyJS & "</" & "script>"
+    End Function
     Public Function SkyToolAlertMessDiv(ByVal SkyInfo As String) As String
         Dim SMO As String = SkyChinaName + "提示您:"
         SMO = SkyInfo
@@ -725,6 +729,13 @@ Public Class SkyEduBase
             Response.Write(SkyToolAlertMessBack("对不起，您输入的内容需要是整数才能执行操作！"))
             Response.End()
         End If
+    End Function
+    '需要是数字：空值返回0
+    Public Function SkyToolIsFloat(ByVal Para As String) As String
+        If Para Is Nothing OrElse Para = "" Then Return "0"
+        If IsNumeric(Para) = True Then Return Para
+        Response.Write(SkyToolAlertMessBack("对不起，您输入的内容需要是数字才能执行操作！"))
+        Response.End()
     End Function
     Public Sub ShowStopInfo(ByVal Info As String)
         Response.Write(SkyToolAlertMessBack(Info))
@@ -1086,6 +1097,19 @@ Public Class SkyEduBase
     'DataGrid 常用函数   ' 不使用PageSize属性
     '注意使用。Rows() 里面为TR 
     '直接以如下形式输入e即可
+    '绑定以后合并一列中相邻的相同单元格
+    Public Sub SkyToolDataGridGroupRows(ByVal Grid As DataGrid, ByVal Col As Integer)
+        Dim First As TableCell = Nothing
+        For Each Item As DataGridItem In Grid.Items
+            Dim Cell As TableCell = Item.Cells(Col)
+            If First IsNot Nothing AndAlso Cell.Text = First.Text Then
+                First.RowSpan = Math.Max(First.RowSpan, 1) + 1
+                Cell.Visible = False
+            Else
+                First = Cell
+            End If
+        Next
+    End Sub
     Public Function SkyToolColorChange(ByRef e As System.Web.UI.WebControls.DataGridItemEventArgs)
         If e.Item.ItemIndex < 0 Then
         Else
@@ -1611,6 +1635,25 @@ Public Class SkyEduBase
             Next
         End If
     End Sub
+    '初始化课程类型、考评组（Application缓存，按ShowID排序）
+    Public Sub SkyInitCourseType(ByRef Drp As DropDownList)
+        SkyInitDrp("SkyCourseType", "CourseTypeName", "CourseTypeID", Drp)
+    End Sub
+    Public Sub SkyInitEvaluationGroup(ByRef Drp As DropDownList)
+        SkyInitDrp("SkyEvaluationGroup", "EvaluationGroupName", "EvaluationGroupID", Drp)
+    End Sub
+    Private Sub SkyInitDrp(ByVal TableName As String, ByVal TextName As String, ByVal ValueName As String, ByRef Drp As DropDownList)
+        Drp.Items.Clear()
+        For Each Row As DataRow In SkyApplicationDs(TableName).Tables(TableName).Rows
+            Drp.Items.Add(New ListItem(Row(TextName).ToString, Row(ValueName).ToString))
+        Next
+    End Sub
+    Private Function SkyApplicationDs(ByVal TableName As String) As DataSet
+        If Application(TableName) Is Nothing Then
+            Application(TableName) = SkyDataCreateDs("Select * From " + TableName + " Order by ShowID Asc", TableName)
+        End If
+        Return Application(TableName)
+    End Function
     Public Function SkyInitClass(ByVal ClassID As String, ByRef Drp As DropDownList)
         Dim DsStudent, TName, SQL As String
         Try
@@ -2395,6 +2438,12 @@ Public Class SkyEduBase
         End If
         SkyGetDepartMent = SReturn
     End Function
+    '根据考评组编号返回考评组名称
+    Public Function SkyGetEvaluationGroupName(ByVal ID As String) As String
+        Dim Rows() As DataRow = SkyApplicationDs("SkyEvaluationGroup").Tables("SkyEvaluationGroup").Select("EvaluationGroupID='" & ID.Replace("'", "''") & "'")
+        If Rows.Length = 0 Then Return SkyChinaSystemNo
+        Return Rows(0)("EvaluationGroupName").ToString
+    End Function
     Public Function SkyGetClass(ByVal ClassID As String) As String
         Dim I As Integer
         Dim Ds As New DataSet
@@ -3132,8 +3181,6 @@ Public Class SkyEduBase
             ApplicationP.Visible = True
             workbookP.Close(False)
             ApplicationP.Quit()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(workbookP)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ApplicationP)
             workbookP = Nothing
             ApplicationP = Nothing
             GC.Collect()
@@ -3202,8 +3249,6 @@ Public Class SkyEduBase
             ApplicationP.Visible = True
             workbookP.Close(False)
             ApplicationP.Quit()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(workbookP)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ApplicationP)
             workbookP = Nothing
             ApplicationP = Nothing
             GC.Collect()
@@ -3285,8 +3330,6 @@ Public Class SkyEduBase
             ApplicationP.Visible = True
             workbookP.Close(False)
             ApplicationP.Quit()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(workbookP)
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ApplicationP)
             workbookP = Nothing
             ApplicationP = Nothing
             GC.Collect()
@@ -3340,6 +3383,13 @@ Public Class SkyEduBase
         Application(TName) = Nothing
     End Function
 
+    '课程类型、考评组修改后重新生成Application
+    Public Sub ApplicationSkyCourseTypeNothing()
+        Application("SkyCourseType") = Nothing
+    End Sub
+    Public Sub ApplicationSkyEvaluationGroupNothing()
+        Application("SkyEvaluationGroup") = Nothing
+    End Sub
     '根据课程号码返回课程信息
     Public Function SkyCourseNewInfo(ByVal CID As String) As String
         TName = "SkyCourse"

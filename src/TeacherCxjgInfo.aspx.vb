@@ -50,43 +50,43 @@ Public Class TeacherCxjgInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
         If Page.IsPostBack = False Then
-            RaldanoSQLErrorInit()
+            SkySQLErrorInit()
         End If
         If Page.IsPostBack = False Then
-            RaldanoUserJWCLogin()
+            SkyUserJWCLogin()
             GoUrlInfo()
         End If
     End Sub
 #Region "自定义子程"
     Private Sub GoUrlInfo()
-        Literal1.Text = RaldanoToolReplaceBadR(Request.QueryString("a"))
-        Literal2.Text = RaldanoToolReplaceBadR(Request.QueryString("b"))
-        Literal3.Text = RaldanoToolReplaceBadR(Request.QueryString("c"))
-        Dim myID As String = RaldanoToolReplaceBadR(Request.QueryString("c"))
-        Dim CSQL As String = "Select UserName From raldanoTeacher Where UserID='" & myID & "'"
-        Literal8.Text = RaldanoDataSQLExecuteScalar(CSQL)
+        Literal1.Text = SkyToolReplaceBadR(Request.QueryString("a"))
+        Literal2.Text = SkyToolReplaceBadR(Request.QueryString("b"))
+        Literal3.Text = SkyToolReplaceBadR(Request.QueryString("c"))
+        Dim myID As String = SkyToolReplaceBadR(Request.QueryString("c"))
+        Dim CSQL As String = "Select UserName From SkyTeacher Where UserID='" & myID & "'"
+        Literal8.Text = SkyDataSQLExecuteScalar(CSQL)
 
-        Literal4.Text = RaldanoToolReplaceBadR(Request.QueryString("d"))
-        Literal5.Text = RaldanoToolReplaceBadR(Request.QueryString("e"))
-        Literal6.Text = RaldanoToolReplaceBadR(Request.QueryString("f"))
-        Literal7.Text = RaldanoToolReplaceBadR(Request.QueryString("g"))
+        Literal4.Text = SkyToolReplaceBadR(Request.QueryString("d"))
+        Literal5.Text = SkyToolReplaceBadR(Request.QueryString("e"))
+        Literal6.Text = SkyToolReplaceBadR(Request.QueryString("f"))
+        Literal7.Text = SkyToolReplaceBadR(Request.QueryString("g"))
 
         Dim RaldanoUserName(10) As String
-        RaldanoUserName(1) = RaldanoToolReplaceBadR(Request.QueryString("a"))
+        RaldanoUserName(1) = SkyToolReplaceBadR(Request.QueryString("a"))
         HyperLink1.NavigateUrl = "TeacherCxjgList.aspx?a=" & RaldanoUserName(1)
         ShowUserInfo(RaldanoUserName(1))
 
-        RaldanoUserName(2) = RaldanoToolReplaceBadR(Request.QueryString("b"))
-        RaldanoUserName(7) = CType(Session(RaldanoUserID), String)
-        RaldanoUserName(10) = CType(Session(RaldanoUserType), String)
-        Dim ID As String = RaldanoToolReplaceBadR(Request.QueryString("ID"))
+        RaldanoUserName(2) = SkyToolReplaceBadR(Request.QueryString("b"))
+        RaldanoUserName(7) = CType(Session(SkyUserID), String)
+        RaldanoUserName(10) = CType(Session(SkyUserType), String)
+        Dim ID As String = SkyToolReplaceBadR(Request.QueryString("ID"))
     End Sub
     Private Function ShowUserInfo(ByVal RaldanoCID As String)
         Dim RaldanoUserTotal As Integer = 0
         Dim RaldanoUserCount As Integer
-        Dim RaldanoTeacherCorse As String = "RaldanoTeacherCorse"
-        SQL = "Select RaldanoCorseInt,InUserType From " & RaldanoTeacherCorse & " Where RaldanoCID='" & RaldanoCID & "'"
-        Dim myDTCP As DataTable = RaldanoDataCreateDT(SQL, RaldanoTeacherCorse)
+        Dim RaldanoTeacherCorse As String = "SkyTeacherCorse"
+        SQL = "Select SkyCorseInt,InUserType From " & RaldanoTeacherCorse & " Where SkyCID='" & RaldanoCID & "'"
+        Dim myDTCP As DataTable = SkyDataCreateDT(SQL, RaldanoTeacherCorse)
         Dim rowCP() As DataRow
         Dim RaldanoXSX As String
         Dim RaldanoPjfs As String
@@ -106,14 +106,14 @@ Public Class TeacherCxjgInfo
         '=======================
         '评价学生分数线
         Literal11.Text = RaldanoXSX
-        RaldanoTeacherCorse = "RaldanoGrade"
-        SQL = "Select * From " & RaldanoTeacherCorse & " Where RaldanoNum<=" & RaldanoPjfs.ToString & " Order By RaldanoNum Desc"
-        Dim myDT As DataTable = RaldanoDataCreateDT(SQL, RaldanoTeacherCorse)
+        RaldanoTeacherCorse = "SkyGrade"
+        SQL = "Select * From " & RaldanoTeacherCorse & " Where SkyNum<=" & RaldanoPjfs.ToString & " Order By SkyNum Desc"
+        Dim myDT As DataTable = SkyDataCreateDT(SQL, RaldanoTeacherCorse)
         If myDT.Rows.Count <> 0 Then
-            Literal12.Text = RaldanoToolDBNull(myDT.Rows(0)("RaldanoGrade")) & " 分数线:" & RaldanoToolDBNull(myDT.Rows(0)("RaldanoNum"))
+            Literal12.Text = SkyToolDBNull(myDT.Rows(0)("SkyGrade")) & " 分数线:" & SkyToolDBNull(myDT.Rows(0)("SkyNum"))
 
-            Literal13.Text = RaldanoToolDBNull(myDT.Rows(0)("RaldanoInfo"))
-            Literal14.Text = "<Img Src='" & RaldanoToolDBNull(myDT.Rows(0)("RaldanoIMG")) & "'>"
+            Literal13.Text = SkyToolDBNull(myDT.Rows(0)("SkyInfo"))
+            Literal14.Text = "<Img Src='" & SkyToolDBNull(myDT.Rows(0)("SkyIMG")) & "'>"
         End If
 
         RaldanoUserTotal = 0
@@ -131,13 +131,13 @@ Public Class TeacherCxjgInfo
         '=======================
         '评价家长分数线
         Literal18.Text = RaldanoXSX
-        RaldanoTeacherCorse = "RaldanoGrade"
-        SQL = "Select * From " & RaldanoTeacherCorse & " Where RaldanoNum<=" & RaldanoPjfs.ToString & " Order By RaldanoNum Desc"
-        Dim ChildDT As DataTable = RaldanoDataCreateDT(SQL, RaldanoTeacherCorse)
+        RaldanoTeacherCorse = "SkyGrade"
+        SQL = "Select * From " & RaldanoTeacherCorse & " Where SkyNum<=" & RaldanoPjfs.ToString & " Order By SkyNum Desc"
+        Dim ChildDT As DataTable = SkyDataCreateDT(SQL, RaldanoTeacherCorse)
         If ChildDT.Rows.Count <> 0 Then
-            Literal19.Text = RaldanoToolDBNull(ChildDT.Rows(0)("RaldanoGrade")) & " 分数线:" & RaldanoToolDBNull(ChildDT.Rows(0)("RaldanoNum"))
-            Literal20.Text = RaldanoToolDBNull(ChildDT.Rows(0)("RaldanoInfo"))
-            Literal21.Text = "<Img Src='" & RaldanoToolDBNull(ChildDT.Rows(0)("RaldanoIMG")) & "'>"
+            Literal19.Text = SkyToolDBNull(ChildDT.Rows(0)("SkyGrade")) & " 分数线:" & SkyToolDBNull(ChildDT.Rows(0)("SkyNum"))
+            Literal20.Text = SkyToolDBNull(ChildDT.Rows(0)("SkyInfo"))
+            Literal21.Text = "<Img Src='" & SkyToolDBNull(ChildDT.Rows(0)("SkyIMG")) & "'>"
         End If
     End Function
 #End Region

@@ -144,7 +144,7 @@ Public Class excel_score
                 SkyDBnoruningInt = SkyDBnoruningInt + 1
             Else
                 SkyCT = SkyGetUserName(SelleDexName)
-                If SkyCT = SelleDexSystemNo Or SkyCT = "" Then
+                If SkyCT = SkyChinaSystemNo Or SkyCT = "" Then
                     SkyDBruningInt = SkyDBruningInt + 1
                     SkyNewSelctDR = SkySelectDs.Tables(SelleDexID).NewRow
 

@@ -122,8 +122,8 @@ Partial Public Class pjAdmin_Teacher
                 ' Only tooltips that parse as integer text are kept; others are skipped
                 ' without notice. The parsed value is written back in invariant form, so the
                 ' SQL gets plain digits.
-                If Double.TryParse(SkyTabId.Trim, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, SkyIdNum) Then
-                    str = str + SkyIdNum.ToString(Globalization.CultureInfo.InvariantCulture) + "*"
+                If Double.TryParse(SkyTabId.Trim, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, SkyIdNum) Then
+                    str = str + SkyIdNum.ToString(System.Globalization.CultureInfo.InvariantCulture) + "*"
                 End If
             End If
         Next
@@ -192,20 +192,20 @@ Partial Public Class pjAdmin_Teacher
         ' Each must parse as a number and is replaced by its invariant form, so " 2.50"
         ' becomes "2.5".
         For SkyIdx = 5 To 11
-            If Not Double.TryParse(tmpStr(SkyIdx).Trim, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, SkyNum) Then
+            If Not Double.TryParse(tmpStr(SkyIdx).Trim, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, SkyNum) Then
                 LiteralScript.Text = Me.SkyToolAlertMessage("请输入正确的数字")
                 Exit Sub
             End If
-            tmpStr(SkyIdx) = SkyNum.ToString(Globalization.CultureInfo.InvariantCulture)
+            tmpStr(SkyIdx) = SkyNum.ToString(System.Globalization.CultureInfo.InvariantCulture)
         Next SkyIdx
         ' An ID that came back from the edit form must still parse as an integer, or nothing
         ' is saved.
         If SkyID <> "" Then
-            If Not Double.TryParse(SkyID.Trim, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, SkyNum) Then
+            If Not Double.TryParse(SkyID.Trim, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, SkyNum) Then
                 LiteralScript.Text = Me.SkyToolAlertMessage("请输入正确的数字")
                 Exit Sub
             End If
-            SkyID = SkyNum.ToString(Globalization.CultureInfo.InvariantCulture)
+            SkyID = SkyNum.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         Dim SkyCount As Integer
         Dim SkyOp As String
@@ -264,7 +264,7 @@ Partial Public Class pjAdmin_Teacher
     ''' </summary>
     Private Function SkyIsID(ByVal SkyValue As String) As Boolean
         Dim SkyNum As Double
-        Return Double.TryParse(SkyValue.Trim, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, SkyNum)
+        Return Double.TryParse(SkyValue.Trim, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, SkyNum)
     End Function
 
 
