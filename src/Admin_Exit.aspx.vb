@@ -26,6 +26,8 @@ Public Class AdminExit
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
+        Session.Abandon()
+        Response.Redirect("/admin/skyLogin.aspx")
     End Sub
 
 End Class

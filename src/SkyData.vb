@@ -21,22 +21,23 @@ Namespace Global.Sky.Education.Data
             Return Conn
         End Function
 
-        Private Function SkyCommand(ByVal Conn As SqliteConnection, ByVal SQL As String) As SqliteCommand
+        '命令：Values 依次为参数 @p0、@p1 …
+        Private Function SkyCommand(ByVal Conn As SqliteConnection, ByVal SQL As String, ByVal ParamArray Values() As Object) As SqliteCommand
             Dim M As Match = TopN.Match(SQL)
             If M.Success Then SQL = M.Groups(1).Value & M.Groups(3).Value & " Limit " & M.Groups(2).Value
-            Return New SqliteCommand(SQL, Conn)
+            Dim Cmd As New SqliteCommand(SQL, Conn)
+            For I As Integer = 0 To Values.Length - 1
+                Cmd.Parameters.Add(New SqliteParameter("@p" & I, Values(I)))
+            Next
+            Return Cmd
         End Function
 
         '数据集 DataSet
         Public Function DataskyDataCreateDs(ByVal SQL As String, ByVal TName As String) As DataSet
-            Dim Ds As New DataSet
-            Using Conn As SqliteConnection = SkyConnection(), Adapter As New SqliteDataAdapter(SkyCommand(Conn, SQL))
-                Adapter.Fill(Ds, TName)
-            End Using
-            Return Ds
+            Return DataskyDataCreateDs(SQL, TName, 0, 0)
         End Function
 
-        '分页数据集：只取从 StartRecord 开始的 MaxRecords 条记录
+        '分页数据集：只取从 StartRecord 开始的 MaxRecords 条记录（MaxRecords 为0时取全部）
         Public Function DataskyDataCreateDs(ByVal SQL As String, ByVal TName As String, ByVal StartRecord As Integer, ByVal MaxRecords As Integer) As DataSet
             Dim Ds As New DataSet
             Using Conn As SqliteConnection = SkyConnection(), Adapter As New SqliteDataAdapter(SkyCommand(Conn, SQL))
@@ -45,18 +46,23 @@ Namespace Global.Sky.Education.Data
             Return Ds
         End Function
 
-        Public Function DataskyDataCreateDT(ByVal SQL As String, ByVal TName As String) As DataTable
-            Return DataskyDataCreateDs(SQL, TName).Tables(TName)
+        Public Function DataskyDataCreateDT(ByVal SQL As String) As DataTable
+            Return DataskyDataCreateDT(SQL, "Table")
         End Function
 
-        Public Function DataskyDataCreateDT(ByVal SQL As String) As DataTable
-            Return DataskyDataCreateDs(SQL, "Table").Tables("Table")
+        '数据表：Values 为SQL中的参数 @p0、@p1 …
+        Public Function DataskyDataCreateDT(ByVal SQL As String, ByVal TName As String, ByVal ParamArray Values() As Object) As DataTable
+            Dim Ds As New DataSet
+            Using Conn As SqliteConnection = SkyConnection(), Adapter As New SqliteDataAdapter(SkyCommand(Conn, SQL, Values))
+                Adapter.Fill(Ds, TName)
+            End Using
+            Return Ds.Tables(TName)
         End Function
 
         '执行SQL：成功返回0，失败返回1
-        Public Function DataskyDataSqlOpr(ByVal SQL As String) As Integer
+        Public Function DataskyDataSqlOpr(ByVal SQL As String, ByVal ParamArray Values() As Object) As Integer
             Try
-                Using Conn As SqliteConnection = SkyConnection(), Cmd As SqliteCommand = SkyCommand(Conn, SQL)
+                Using Conn As SqliteConnection = SkyConnection(), Cmd As SqliteCommand = SkyCommand(Conn, SQL, Values)
                     Cmd.ExecuteNonQuery()
                 End Using
                 Return 0

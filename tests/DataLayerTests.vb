@@ -26,6 +26,7 @@ Public Class DataLayerTests
         Assert.Equal(2, Rows.Count)
         Assert.Equal("Term3", Rows(0)("Skyterm"))
         Assert.Equal("Term4", Rows(1)("Skyterm"))
+        Assert.Equal(5, Data.DataskyDataCreateDs("Select * From SkyTerm", "SkyTerm").Tables("SkyTerm").Rows.Count)
     End Sub
 
     <Fact>
@@ -34,6 +35,7 @@ Public Class DataLayerTests
         Assert.Equal(1, Dt.Rows.Count)
         Assert.Equal("Term5", Dt.Rows(0)("Skyterm"))
         Assert.Equal("2", Data.DataskyDataSQLExecuteScalar("Select ShowID From SkyTerm Where Skyterm='term2'"))
+        Assert.Equal(1, Data.DataskyDataCreateDT("Select * From SkyTerm Where Skyterm=@p0 And ShowID=@p1", "SkyTerm", "TERM3", 3).Rows.Count)
     End Sub
 
     <Fact>
