@@ -252,6 +252,7 @@ Public Class Admin_Class
             Btn2.Enabled = False
             Me.TxtTerm2.Text = ""
             Me.TxtTerm2.ToolTip = ""
+            Call ShowFpage()
         Else
             SkyLog = "修改班级信息失败！"
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)

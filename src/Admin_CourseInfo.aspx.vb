@@ -399,7 +399,7 @@ Public Class Admin_CourseInfo
                 '//////////////////////////////////////////
                 Dim ItemNum As Integer
                 Dim CourseName, SkyCT As String
-                If MyCourse(3) <> "" Then
+                If MyCourse(3) <> "" Or MyCourse(4) <> "" Then
                     Dim sCodeClass() As String
                     For Each CourseName In SkyCourseCode
                         sCodeClass = CourseName.Split(SkyCourseX.ToString)

@@ -157,6 +157,7 @@ Public Class Admin_Depart
             ' ID holds the full Delete statement by now, so the log records the SQL, not the raw
             ' IDs.
             SkyLogInfo(SkyLog, "str=" & ID.ToString)
+            Application("SkyDepartMent") = Nothing
         End If
     End Function
 
@@ -205,6 +206,7 @@ Public Class Admin_Depart
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)
         End If
         SkyLogInfo(SkyLog, "名称=" & MyArray(1))
+        Application("SkyDepartMent") = Nothing
 
 
     End Sub
@@ -244,12 +246,14 @@ Public Class Admin_Depart
             TxtTerm2.Text = ""
             TxtTerm2.ToolTip = ""
             TxtShowID2.Text = ""
+            ShowFpage()
 
         Else
             SkyLog = "修改院系信息失败！"
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)
         End If
         SkyLogInfo(SkyLog, "ID=" & MyArray(0))
+        Application("SkyDepartMent") = Nothing
 
     End Sub
 End Class

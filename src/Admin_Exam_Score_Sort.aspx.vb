@@ -56,7 +56,7 @@ Partial Public Class ExamScoreSort
         SqlStr += " WHERE (((A.SkyCID)=[B].[SkyCID]) AND ((A.ID)=" & id.ToString & "))"
         dt = SkyDataCreateDT(SqlStr)
         If dt.Rows.Count <> 0 Then
-            LiteralTerm.Text = SkyGetTermName(SkyToolDBNull(dt.Rows(0).Item("A.SkyTerm")))
+            LiteralTerm.Text = SkyGetTermName(SkyToolDBNull(dt.Rows(0).Item("SkyTerm")))
             LiteralCourse.Text = SkyToolDBNull(dt.Rows(0).Item("SkyCName"))
             Str = SkyToolDBNull(dt.Rows(0).Item("SkyDID"))
             LiteralDepartment.Text = SkyGetDepartMent(Str)

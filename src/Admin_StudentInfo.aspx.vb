@@ -189,6 +189,7 @@ Public Class Admin_StudentInfo
         If ID <> "" Then
             XqBj = "Update " & TName & " Set "
             XqBj = XqBj & " SkyDepart='" & Xq(1) & "'"
+            XqBj = XqBj & ",SkyClass='" & Xq(2) & "'"
             XqBj = XqBj & ",UserID='" & Xq(3) & "'"
             XqBj = XqBj & ",UserPwd='" & ArrT(1) & "'"
             XqBj = XqBj & ",UserName='" & ArrT(2) & "'"

@@ -277,9 +277,8 @@ Public Class Admin_Term
         TestStr(0) = TxtTermID2.Text.ToString
         TestStr(1) = TxtTerm2.Text.ToString.Trim
         TestStr(2) = TxtShowID2.Text.ToString.Trim
-        ' Saving an edit always writes SkyMain=0, so editing the default term removes its default
-        ' flag.
-        TestStr(3) = "0"
+        ' Saving an edit keeps the row's SkyMain (SkyMain=SkyMain), so the default term stays default.
+        TestStr(3) = "SkyMain"
         TestStr(4) = TxtTime2.Text.ToString
         ' Overrides the TxtTermID2 value. The ID used by the update comes from the ToolTip filled
         ' when a row's modify command ran.

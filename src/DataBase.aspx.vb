@@ -81,8 +81,8 @@ Public Class Admin_DataBase
         Dim sql As String
         tabName = "SkyMenu"
         sql = TxtSql.Text.ToString
-        ds = SkyDataCreateDs(sql, tabName)
         Try
+            ds = SkyDataCreateDs(sql, tabName)
             DataGridSql.DataSource = ds
             DataGridSql.DataBind()
             ds.Dispose()

@@ -97,8 +97,6 @@ Public Class Admin_Design
         SkyTmp(2) = TxtUserPwd.Text.ToString
         SkyTmp(3) = TxtSName.Text.ToString
         SkyTmp(4) = TxtPage.Text.ToString
-        Session(SkySpage) = SkyTmp(4)
-        Session(SchoolName) = SkyTmp(3)
         If RadYes.Checked = True Then
             SkyTmp(5) = "1"
         Else
@@ -155,6 +153,8 @@ Public Class Admin_Design
             I = -1
         End If
         If I = 0 Then
+            Session(SkySpage) = SkyTmp(4)
+            Session(SchoolName) = SkyTmp(3)
             Dim SkyDs As New DataSet
             SkyTable = "SkyAdmin"
             SkySQL = "Select top 1 * From " & SkyTable & " Order By ID Asc"

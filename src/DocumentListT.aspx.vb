@@ -301,6 +301,24 @@ Public Class DocumentListT
 
     End Sub
 
+    Private Sub DataShow_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataListCommandEventArgs) Handles DataShow.ItemCommand
+        '文件更名、删除：DataKeys 为文件链接，其文字为文件名
+        Dim FName As String = System.Text.RegularExpressions.Regex.Replace(CStr(DataShow.DataKeys(e.Item.ItemIndex)), "<[^>]*>", "")
+        Dim FPath As String = TxtPath.Text.ToString.TrimEnd("/"c) & "/" & FName '文件的虚路径
+        If e.CommandName = "ReName" Then
+            Session("MeRename") = FPath
+            Session("MeReNameGoUrl") = Request.Url.ToString
+            Response.Redirect("DocumentReName.aspx")
+        ElseIf e.CommandName = "DelFile" Then
+            Dim FullName As String = Server.MapPath(FPath)
+            If IsInUploadFolder(FullName) AndAlso File.Exists(FullName) Then
+                File.Delete(FullName)
+                SkyLogInfo("删除文件", "文件:" & FPath)
+            End If
+            InitList()
+        End If
+    End Sub
+
     Private Function IsInUploadFolder(ByVal fullPath As String) As Boolean '判断物理路径是否位于上传根目录之下
         Dim root As String = System.IO.Path.GetFullPath(Server.MapPath("/upload/")).TrimEnd("\"c, "/"c) & System.IO.Path.DirectorySeparatorChar
         Dim target As String = System.IO.Path.GetFullPath(fullPath)

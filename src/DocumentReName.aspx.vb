@@ -27,10 +27,10 @@ Public Class DocumentReName
             Dim qPath As String = Request.QueryString("path")
             If Not qPath Is Nothing Then
                 Dim goUrl As String
-                ' A null value or "xiangxi" picks documentlist.aspx; any other value picks
-                ' documentlistt.aspx.
+                ' The detailed list (documentlist.aspx) is not part of the site, so both views
+                ' show the folder in documentlistt.aspx.
                 If Session("meuploaddisplay") Is Nothing Or Session("meuploaddisplay") = "xiangxi" Then
-                    goUrl = "documentlist.aspx?path=" & qPath.ToLower
+                    goUrl = "documentlistt.aspx?path=" & qPath.ToLower
                 Else
                     goUrl = "documentlistt.aspx?path=" & qPath.ToLower
                 End If

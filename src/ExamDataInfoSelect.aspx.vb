@@ -40,7 +40,7 @@ Public Class ExamDataInfoSelect
         ExamType = SkyToolReplaceBadR(Request.QueryString("C"))
         ExamValue = SkyToolReplaceBadR(Request.QueryString("D"))
         LiteralSort.Text = SkyExamSortName(ExamSort)
-        LiteralType.Text = SkyExamType(ExamType)
+        LiteralType.Text = SkyExamItemName(ExamType)
         LiteralNumber.Text = Server.HtmlEncode(ExamNumber)
         ListSelect.Attributes.Add("onClick", "SkyDoSelect();")
         ListSelect.Attributes.Add("onchange", "SkyDoSelect();")
@@ -57,7 +57,7 @@ Public Class ExamDataInfoSelect
                 ID = CStr(DBData.Rows(k).Item("ID"))
                 SelectItem.Value = ID
                 SelectItem.Text = SkyToolDBNull(DBData.Rows(k).Item("ID")) & SkyExamDot & SkyToolDBNull(DBData.Rows(k).Item("DName"))
-                If ExamValue.IndexOf(ID) >= 0 Then
+                If ("," & ExamValue & ",").IndexOf("," & ID & ",") >= 0 Then
                     SelectItem.Selected = True
                 Else
                     SelectItem.Selected = False

@@ -176,9 +176,9 @@ Public Class ExamSaveFormInfo
                 ScoreAllInfo += TempBSql.Trim(SkyExamDotInner) + SkyExamDot
                 LoopNum += 1
             Loop
-            AnswerInfo = AnswerInfo.Trim(SkyExamDot)
-            ScoreInfo = ScoreInfo.Trim(SkyExamDot)
-            ScoreAllInfo = ScoreAllInfo.Trim(SkyExamDot)
+            AnswerInfo = AnswerInfo.TrimEnd(SkyExamDot)
+            ScoreInfo = ScoreInfo.TrimEnd(SkyExamDot)
+            ScoreAllInfo = ScoreAllInfo.TrimEnd(SkyExamDot)
             TSysInfo = SkyJG + "<br><b>您考试的成绩详细信息</b>:" + DInfo + SkyExamDDesign
             TSysInfo += SkyJG + "<br><b>您答对的题的知识点有</b>:" + SkyGetKnowInfo(TrueIDInfo.ToString).Replace(SkyExamDot, "、") + SkyExamDDesign
             TSysInfo += SkyJG + "<br><b>您答错的题的知识点有</b>:" + SkyGetKnowInfo(FalseIDInfo.ToString).Replace(SkyExamDot, "、") + SkyExamDDesign
@@ -215,6 +215,8 @@ Public Class ExamSaveFormInfo
                     If LoopNum = 0 Then
                         Application.Lock()
                         Application(SkyExamLeft + UserAnswer) = Nothing
+                        ' The result lists name the paper from the cached paper table: reload it so a new paper is named.
+                        Application("SkyExamPapers") = Nothing
                         Application.UnLock()
                         LiteralInfo.Text = "恭喜您，您的考试数据提交成功，详细信息如下："
                         SQL = "Update SkyExamPapers Set PENum=PENum+1 Where ID=" + CheckValue
@@ -243,6 +245,8 @@ Public Class ExamSaveFormInfo
     End Sub
     '获取知识点信息的函数
     Public Function SkyGetKnowInfo(ByVal Info As String) As String
+        ' SkyExamPoint names points from a cached table: reload it so points added since are named.
+        Application("SkyExamPoint") = Nothing
         Info = Info.Trim(SkyExamDotInner)
         If Info = "" Then
             SkyGetKnowInfo = ""
@@ -289,7 +293,7 @@ Public Class ExamSaveFormInfo
             ' The comma-joined posted values and the separators in the standard answer are removed
             ' before comparing. The comparison ignores letter case.
             Answer = Answer.Replace(",", "")
-            TAnswer = TAnswer.Replace(SkyExamDot, "")
+            TAnswer = TAnswer.Replace(SkyExamDot, "").Replace(SkyExamSplit, "")
             If TAnswer.ToLower = Answer.ToLower Then
                 myflag = True
             Else

@@ -39,7 +39,7 @@ Public Class ExamScoreInfo
         dt = SkyDataCreateDT(SQL)
         If dt.Rows.Count <> 0 Then
             LiteralInfo.Text = SkyExamPapers(SkyToolDBNull(dt.Rows(0)("PID")))
-            LiteralUserID.Text = SkyExamType(SkyToolDBNull(dt.Rows(0)("UserID")))
+            LiteralUserID.Text = SkyGetUserName(SkyToolDBNull(dt.Rows(0)("UserID")))
             LiteralSL.Text = SkyToolDBNull(dt.Rows(0)("LCount"))
             LiteralZF.Text = SkyToolDBNull(dt.Rows(0)("LSysScore"))
             LiteralScore.Text = SkyToolDBNull(dt.Rows(0)("LScore"))

@@ -168,6 +168,7 @@ Public Class ExamSortSmall
             End If
             ' The log entry is written on success and on failure, together with the SQL text.
             SkyLogInfo(SkyLog, "str=" & strValue.ToString)
+            UpDateSkyExamSort()
         End If
     End Function
 
@@ -196,6 +197,7 @@ Public Class ExamSortSmall
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)
         End If
         SkyLogInfo(SkyLog, "Name=" & strParam(1).ToString)
+        UpDateSkyExamSort()
     End Sub
 
     '修改
@@ -226,5 +228,6 @@ Public Class ExamSortSmall
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)
         End If
         SkyLogInfo(SkyLog, "ID=" & strparam(0).ToString)
+        UpDateSkyExamSort()
     End Sub
 End Class

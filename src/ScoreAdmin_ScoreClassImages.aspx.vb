@@ -154,7 +154,7 @@ Public Class ScoreAdmin_ScoreClassImages
         SortA(2) = Me.DrpBj.Items.Item(Me.DrpBj.SelectedIndex).Value.Trim
         SortA(5) = Me.DropTerm.Items.Item(Me.DropTerm.SelectedIndex).Value.Trim
         MyTerm = "SkyStudent"
-        If SortA(1) = "0" Or SortA(2) = "0" Or SortA(3) = "0" Then
+        If SortA(1) = "0" Or SortA(2) = "0" Or SortA(5) = "0" Then
             LiteralScript.Text = SkyToolAlertMessage("必须选择学期和班级等信息")
         Else
             LiteralInfo.Text = Me.DrpBj.SelectedItem.Text & " " & Me.DropTerm.SelectedItem.Text & " 成绩表"
@@ -328,12 +328,12 @@ Public Class ScoreAdmin_ScoreClassImages
                 Dim sql3 As String
                 Dim rows() As DataRow
                 sql3 = "SkyCID='" & Replace(SZ(1, pf + 1), "'", "''") & "'"
-                rows = dsx.Tables(Table).Select(sql3)
                 For i = 0 To dt.Rows.Count - 1
-                    If i > UBound(rows) Then
+                    rows = dsx.Tables(Table).Select(sql3 & " And UserID='" & Replace(dt.Rows(i).Item("UserID"), "'", "''") & "'")
+                    If UBound(rows) < 0 Then
                         dt.Rows(i).Item(pf) = "0"
                     Else
-                        dt.Rows(i).Item(pf) = rows(i).Item("ScoreZH")
+                        dt.Rows(i).Item(pf) = rows(0).Item("ScoreZH")
                     End If
                 Next
             Next

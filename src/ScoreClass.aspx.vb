@@ -102,7 +102,7 @@ Partial Class ScoreAdmin_ScoreClass
         A(1) = DrpSearch.Items(DrpSearch.SelectedIndex).Value.Trim '学院编号
         A(2) = DrpBj.Items(DrpBj.SelectedIndex).Value.Trim      '班级编号
         A(5) = DropTerm.Items(DropTerm.SelectedIndex).Value.Trim	'学期
-        If A(1) = "0" Or A(2) = "0" Or A(3) = "0" Then
+        If A(1) = "0" Or A(2) = "0" Or A(5) = "0" Then
             LiteralScript.Text = Me.SkyToolAlertMessage("必须选择学期和班级等信息")
             Exit Sub
         End If
@@ -287,13 +287,9 @@ Partial Class ScoreAdmin_ScoreClass
         '下面为取出总分,用动态循环，取出所有的成绩信息包括总分
         For j = 3 To Yes - 5
             CID = "SkyCID='" + SZ(1, j + 1) + "'"
-            drs = ds3.Tables(tbname).Select(CID)  '获取所有学生的此门科目的成绩在drs数组中
             For i = 0 To dtb.Rows.Count - 1
-                ' Student row i takes the i-th score row for this course by position, not by
-                ' UserID. It lines up only while both queries order by UserID and every student
-                ' has exactly one score row per course. Students past the end of the score rows
-                ' get 0.
-                If i > UBound(drs) Then dtb.Rows(i)(j) = "0" Else dtb.Rows(i)(j) = drs(i)("ScoreZH")
+                drs = ds3.Tables(tbname).Select(CID + " And UserID='" + Replace(dtb.Rows(i)("UserID"), "'", "''") + "'")  '获取该学生此门科目的成绩在drs数组中
+                If UBound(drs) < 0 Then dtb.Rows(i)(j) = "0" Else dtb.Rows(i)(j) = drs(0)("ScoreZH")
             Next
         Next
 

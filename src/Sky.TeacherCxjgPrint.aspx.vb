@@ -177,10 +177,11 @@ Public Class TeacherCxjgPrint
         If e.CommandName.ToLower = "admin" Then
 
             ' Cells 2 to 8 are passed as query values a to g in column order. The a to g names
-            ' must stay in step with what TeacherCxjgInfo.aspx reads.
+            ' must stay in step with what TeacherCxjgInfo.aspx reads. Cell 4 shows the teacher's name, so c
+            ' takes the teacher ID kept in its tooltip.
             AS_Str = "&a=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(2).Text.ToString
             AS_Str = AS_Str + "&b=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(3).Text.ToString
-            AS_Str = AS_Str + "&c=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).Text.ToString
+            AS_Str = AS_Str + "&c=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).ToolTip
             AS_Str = AS_Str + "&d=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(5).Text.ToString
             AS_Str = AS_Str + "&e=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(6).Text.ToString
             AS_Str = AS_Str + "&f=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(7).Text.ToString

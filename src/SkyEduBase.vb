@@ -471,7 +471,7 @@ Public Class PriteTecSoft
         '得到带有目录的文件名
         Dim StrName As String
         StrName = Now()
-        StrName = StrName.Replace(" ", "").Replace("上午", "").Replace("下午", "").Replace(":", "").Replace("-", "")
+        StrName = StrName.Replace(" ", "").Replace("上午", "").Replace("下午", "").Replace(":", "").Replace("-", "").Replace("/", "")
         '文件名组成：时间-图片文件名(带有扩展名)
         Return StrName
     End Function
@@ -580,7 +580,7 @@ Public Class PriteTecSoft
         Dim SMO As String = SkyChinaName + "提示您:"
         SMO = SkyInfo
         Dim StrR As String
-        StrR = "<script language='javascript' src='js/lanvevanMove.js'></script>"
+        StrR = "<script language='javascript' src='/js/lanvevanMove.js'></script>"
         StrR = StrR + "<script language='javascript'>setTexttoDiv(""" & SkyInfo & """);</script>"
         Return StrR
     End Function
@@ -892,7 +892,7 @@ Public Class PriteTecSoft
         SCPage = CPage
         '0.返回数据总数用于分页
         SIAllNum = CType(SkyDataSQLExecuteScalar(SQLstr), Integer)
-        ShowPageButtonMax = SIAllNum
+        If CInt(SIAllNum) > 0 Then ShowPageButtonMax = SIAllNum
         DataShow.PageSize = ShowPageButtonMax
         IAllNum = CType(SIAllNum, Integer)
 
@@ -1673,7 +1673,7 @@ Public Class PriteTecSoft
             SQL = "Select * From " + TName + " Where SkyDID='" + Replace(ClassID, "'", "''") + "' Order by ID Desc"
             Dim Ds As New DataSet
             Ds = SkyDataCreateDs(SQL, TName)
-            Application(TName) = Ds
+            Application(TName) = Nothing
             For I = 0 To Ds.Tables(TName).Rows.Count - 1
                 ListItem1 = New ListItem
                 ListItem1.Text = Ds.Tables(TName).Rows(I)("SkyCName")
@@ -2022,7 +2022,7 @@ Public Class PriteTecSoft
 
         '对Cache进行处理
         If Application(TName) Is Nothing Then
-            SQL = "Select * From " + TName + "  Where ParentID=0 Order by ShowID Asc"
+            SQL = "Select * From " + TName + "  Order by ShowID Asc"
             Ds = SkyDataCreateDs(SQL, TName)
             Application(TName) = Ds
         Else
@@ -2033,10 +2033,12 @@ Public Class PriteTecSoft
             Dim I As Integer
             Dim ListItem1 As ListItem
             For I = 0 To Ds.Tables(TName).Rows.Count - 1
+                If Ds.Tables(TName).Rows(I)("ParentID") = 0 Then
                 ListItem1 = New ListItem
                 ListItem1.Text = Ds.Tables(TName).Rows(I)("SName")
                 ListItem1.Value = Ds.Tables(TName).Rows(I)("ID")
                 Drp.Items.Add(ListItem1)
+                End If
             Next
         End If
     End Sub
@@ -2456,7 +2458,7 @@ Public Class PriteTecSoft
         SQL = "Select * From " + TName + " Where SkyCID='" + Replace(ClassID, "'", "''") + "' Order by ID Desc"
 
         Ds = SkyDataCreateDs(SQL, TName)
-        Application(TName) = Ds
+        Application(TName) = Nothing
         For I = 0 To Ds.Tables(TName).Rows.Count - 1
             If Ds.Tables(TName).Rows(I)("SkyCID") = ClassID Then
                 SReturn = Ds.Tables(TName).Rows(I)("SkyCName")
@@ -3301,7 +3303,8 @@ Public Class PriteTecSoft
                             If ASkyStr = "课程编号" Or ASkyStr = "学生学号" Or ASkyStr = "学生编号" Or ASkyStr = "教师编号" Then
                                 ApplicationP.Cells(IR + 2, IC).NumberFormat = "@"
                             End If
-                            STstr = DT.Items(IR).Cells(II).Text.ToString
+                            '单元格文字为HTML（空单元格为&nbsp;），写入Excel前解码
+                            STstr = HttpUtility.HtmlDecode(DT.Items(IR).Cells(II).Text.ToString).Trim(ChrW(160))
                             ApplicationP.Cells(IR + 2, IC) = SkyToolDBNull(STstr)
                         End If
                     End If

@@ -116,6 +116,8 @@ Partial Public Class TeacherCxjgListImages
             Tint = SkyDataSQLOpr(Sqlstr)
             If Tint = 0 Then
                 LiteralScript.Text = SkyToolAlertMessage("删除成功!")
+                ShowFpage()
+                ShowGDIImages()
             Else
                 LiteralScript.Text = SkyToolAlertMessage("删除失败!")
                 Response.Write(Sqlstr)

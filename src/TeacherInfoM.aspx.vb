@@ -232,7 +232,7 @@ Public Class TeacherInfoM
             End If
         End If
         Call SkyLogInfo("教师信息修改", "info=" & Info.ToString)
-        LiteralScript.Text = Me.SkyToolAlertShowMess(Info, "Admin_Teacher.aspx")
+        LiteralScript.Text = Me.SkyToolAlertShowMess(Info, SkyToolCurrentUrl())
     End Sub
     Private Function NumTostr(ByVal I As Integer) As String
         Dim TSTR As String

@@ -211,7 +211,7 @@ Public Class TeacherSingleAnalysis : Inherits PriteTecSoft
         Dim iAll As Integer = 0
 
         For i As Integer = 0 To UBound(sOneCount)
-            iAll += CInt(sOneCount(i)) + 1
+            iAll += CInt(sOneCount(i))
         Next
 
         Dim sReturn As String = ""

@@ -85,7 +85,7 @@ Public Class TsCourseControl
         ' The template is read once for each control instance. A missing file gives "", which is
         ' not Nothing, so it is not read again, and every cell ends up showing "--".
         If TsStrApp Is Nothing Then
-            Dim strFile As String = "/Admin/xml/TsCouser.html"
+            Dim strFile As String = "/admin/xml/TsCouser.html"
             Dim GetStr As String = SkyFileRead(strFile)
             TsStrUser = GetStr
             TsStrApp = TsStrUser

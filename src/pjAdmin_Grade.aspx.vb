@@ -150,6 +150,7 @@ Public Class pjAdmin_Grade
             TxtIMG.Text = ""
             LiteralScript.Text = SkyToolAlertMessage(ActionNname & "成功")
             Btn1.Text = "确认增加"
+            ShowFpage()
             SkyLogInfo("评价等级", ActionNname)
         Else
             LiteralScript.Text = SkyToolAlertMessage(ActionNname & "增加评价失败")

@@ -176,7 +176,7 @@ Public Class ScoreAdmin_HeightSearch
             ' The trailing "*" leaves an empty last element, which the loop skips. For example,
             ' "12*15*" splits to "12", "15" and "", UBound is 2, and j runs 0 to 1.
             Dim s() As String = strid.Split("*")
-            strid = "Delete From SkyExamPapers Where"
+            strid = "Delete From SkyScore Where"
             For j = 0 To UBound(s) - 1
                 strid = strid & " ID=" & s(j).ToString & " or"
             Next j
@@ -185,10 +185,10 @@ Public Class ScoreAdmin_HeightSearch
             j = SkyDataSQLOpr(strid)
             ' A return value of 0 is treated as success.
             If j = 0 Then
-                SkyLog = "删除试卷信息成功!"
+                SkyLog = "删除成绩信息成功!"
                 LiteralScript.Text = SkyToolAlertShowMess(SkyLog, SkyToolCurrentUrl)
             Else
-                SkyLog = "删除试卷信息失败！"
+                SkyLog = "删除成绩信息失败！"
                 LiteralScript.Text = SkyToolAlertMessage(SkyLog)
             End If
             SkyLogInfo(SkyLog, "str=" & strid.ToString)
@@ -233,7 +233,7 @@ Public Class ScoreAdmin_HeightSearch
         ' The score condition is added only when the cleaned keyword is a number, the column is
         ' one word or one bracketed word, and the operator is a single comparison. For example,
         ' column X, ">=" and "60" give " And X>=60".
-        myarr(7) = SkyToolIsInt(myarr(7))
+        If myarr(7) <> "" Then myarr(7) = SkyToolIsInt(myarr(7))
         If myarr(7) <> "" _
             AndAlso System.Text.RegularExpressions.Regex.IsMatch(myarr(5), "^(\w+|\[\w+\])$") _
             AndAlso System.Text.RegularExpressions.Regex.IsMatch(myarr(6), "^\s*(=|<>|!=|<=|>=|<|>)\s*$") _

@@ -44,7 +44,7 @@ Public Class studentScoreInfo
 	Private Sub ShowStudentScoreInfo()
 		Dim id As String
 		id = SkyToolChkIsInt(Request.QueryString("ID"))
-		If id <> "" Then
+		If id <> "" And id <> "error" Then
 			Dim dt As DataTable
 			Dim strSql As String
 			Dim TableName As String = "SkyScore"

@@ -39,6 +39,41 @@ Public Class SiteClient
         Return Post(New Uri(Url).PathAndQuery, All.ToArray)
     End Function
 
+    '上传文件（multipart/form-data）：Files 为 控件名, 文件名, 内容 …；Fields 与隐藏字段同 Post
+    Public Function PostFiles(ByVal Path As String, ByVal Files() As String, ByVal ParamArray Fields() As String) As String
+        Dim Boundary As String = "----SiteClient" & Guid.NewGuid().ToString("N")
+        Dim Body As New StringBuilder
+        Dim Part = Sub(Name As String, FileName As String, Value As String)
+                       Body.Append("--" & Boundary & vbCrLf & "Content-Disposition: form-data; name=""" & Name & """")
+                       If FileName IsNot Nothing Then Body.Append("; filename=""" & FileName & """" & vbCrLf & "Content-Type: application/octet-stream")
+                       Body.Append(vbCrLf & vbCrLf & Value & vbCrLf)
+                   End Sub
+        For Each M As Match In Regex.Matches(Html, "<input type=""hidden"" name=""([^""]+)"" id=""[^""]*"" value=""([^""]*)""")
+            If Array.IndexOf(Fields, M.Groups(1).Value) < 0 Then Part(M.Groups(1).Value, Nothing, WebUtility.HtmlDecode(M.Groups(2).Value))
+        Next
+        For I As Integer = 0 To Fields.Length - 2 Step 2
+            Part(Fields(I), Nothing, Fields(I + 1))
+        Next
+        For I As Integer = 0 To Files.Length - 3 Step 3
+            Part(Files(I), Files(I + 1), Files(I + 2))
+        Next
+        Body.Append("--" & Boundary & "--" & vbCrLf)
+        Dim Request As HttpWebRequest = WebRequest.Create(If(Path.StartsWith("http"), Path, BaseUrl & Path))
+        Request.CookieContainer = Cookies
+        Request.Timeout = 300000
+        Request.Method = "POST"
+        Request.ContentType = "multipart/form-data; boundary=" & Boundary
+        Dim Bytes As Byte() = Encoding.UTF8.GetBytes(Body.ToString)
+        Using Stream As Stream = Request.GetRequestStream()
+            Stream.Write(Bytes, 0, Bytes.Length)
+        End Using
+        Using Response As HttpWebResponse = Request.GetResponse()
+            Html = Read(Response)
+            Url = Response.ResponseUri.ToString
+        End Using
+        Return Html
+    End Function
+
     Private Function Send(ByVal Path As String, ByVal Body As String) As String
         Dim Request As HttpWebRequest = WebRequest.Create(If(Path.StartsWith("http"), Path, BaseUrl & Path))
         Request.CookieContainer = Cookies

@@ -22,12 +22,13 @@ Public Class StartPageTests
 
     <Fact>
     Public Sub AdministratorLogsInToTheHomePageWithTheWholeMenu()
+        Dim Before As Integer = CInt(Site.Sql("Select Count(*) From SkyLoginLog Where UserName='admin' And UserType=3;"))
         Dim Client As SiteClient = Site.LoginAdmin()
         Assert.EndsWith("/admin/skyDefault.aspx", Client.Url)
         Assert.Contains("admin（管理员）", Client.Html)
         Assert.Contains("学期管理", Client.Html)
         Assert.Contains("Admin_Exit.aspx", Client.Html)
-        Assert.Equal("1", Site.Sql("Select Count(*) From SkyLoginLog Where UserName='admin' And UserType=3;"))
+        Assert.Equal((Before + 1).ToString, Site.Sql("Select Count(*) From SkyLoginLog Where UserName='admin' And UserType=3;"))
     End Sub
 
     <Fact>

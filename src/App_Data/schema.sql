@@ -494,7 +494,7 @@ INSERT INTO SkyMenu (ID, PiD, NName, NtoolTip, NUrl, NTarget, ShowID, Np, NpAdmi
   (304, 3, '批量增加教师', '批量增加教师', '/Admin_TeacherAuto.aspx', 'main', 4, '3', '123', 0),
 
   (4,  0, '信息发布', '系统公告', '#', '', 4, '123', '123', 0),
-  (401, 4, '系统公告', '公告列表', '/Admin_News.aspx', 'main', 1, '123', '123', 0),
+  (401, 4, '系统公告', '公告列表', '/admin/news/Admin_News.aspx', 'main', 1, '123', '123', 0),
 
   (5,  0, '在线考试', '题库、试卷与考试', '#', '', 5, '123', '123', 0),
   (501, 5, '题库分类', '题库大类', '/School_ExamSort.aspx', 'main', 1, '3', '123', 0),
@@ -534,7 +534,7 @@ INSERT INTO SkyMenu (ID, PiD, NName, NtoolTip, NUrl, NTarget, ShowID, Np, NpAdmi
   (803, 8, '写信', '发送信件', '/BoxIn.aspx', 'main', 3, '123', '123', 0),
 
   (9,  0, '文档管理', '上传文件', '#', '', 9, '123', '123', 0),
-  (901, 9, '文档管理', '上传与管理文件', '/DocumentListT.aspx', 'main', 1, '123', '123', 0),
+  (901, 9, '文档管理', '上传与管理文件', '/DocumentLeft.aspx', 'main', 1, '123', '123', 0),
 
   (10, 0, '课程表', '课程表', '#', '', 10, '123', '123', 0),
   (1001, 10, '班级课程表', '按班级查看课程表', '/TsCouserStudent.aspx', 'main', 1, '123', '123', 0),

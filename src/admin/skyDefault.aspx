@@ -8,7 +8,7 @@
   &nbsp; 当前学期：<asp:Literal id="LiteralTerm" runat="server"></asp:Literal>
   &nbsp; <a href="/Admin_Exit.aspx" target="_top">退出系统</a></td></tr>
 <tr><td width="180" valign="top"><asp:Literal id="LiteralMenu" runat="server"></asp:Literal></td>
-<td valign="top"><iframe name="main" src="/Admin_News.aspx" width="100%" height="600" frameborder="0"></iframe></td></tr>
+<td valign="top"><iframe name="main" src="/admin/news/Admin_News.aspx" width="100%" height="600" frameborder="0"></iframe></td></tr>
 </table>
 </body>
 </html>

@@ -121,25 +121,23 @@ Public Class ScoreAdmin_ScoreAn
         LTJFX.Text = Num2.ToString
         'ShowData 
         L1.Text = RetTable(Num_, Num_, "1.jpg")
-        ' Band bounds are whole numbers, so a fractional score such as 89.5 would fall into no
-        ' band.
         Dim DSl As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=90 And ScoreZh<=100")
         Dim Nd As Integer = UBound(DSl) + 1
         L2.Text = RetTable(Nd, Num_, "2.jpg")
 
-        Dim DSh As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=80 And ScoreZh<=89")
+        Dim DSh As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=80 And ScoreZh<90")
         Dim Nd1 As Integer = UBound(DSh) + 1
         L3.Text = RetTable(Nd1, Num_, "3.jpg")
 
-        Dim DSh_ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=70 And ScoreZh<=79")
+        Dim DSh_ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=70 And ScoreZh<80")
         Dim Nd2 As Integer = UBound(DSh_) + 1
         L4.Text = RetTable(Nd2, Num_, "4.jpg")
 
-        Dim DSh__ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=60 And ScoreZh<=69")
+        Dim DSh__ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=60 And ScoreZh<70")
         Dim Nd3 As Integer = UBound(DSh__) + 1
         L5.Text = RetTable(Nd3, Num_, "5.jpg")
 
-        Dim DSh___ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=0 And ScoreZh<=59")
+        Dim DSh___ As Data.DataRow() = Ds.Tables(Table).Select("ScoreZh>=0 And ScoreZh<60")
         Dim Nd4 As Integer = UBound(DSh___) + 1
         L6.Text = RetTable(Nd4, Num_, "6.jpg")
 

@@ -1,0 +1,32 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="EvaluationGroup.aspx.vb" Inherits="PriteTec.EvaluationGroup" %>
+<html>
+<head><meta http-equiv="Content-Type" content="text/html; charset=utf-8"><title>指标分组</title>
+<script src="/js/sky.js"></script></head>
+<body>
+<form id="Form1" method="post" runat="server">
+<h3><asp:Literal id="LitTitle" runat="server">评价指标分组</asp:Literal></h3>
+<table width="90%"><tr>
+<td><asp:Literal id="LSelectAll" runat="server"></asp:Literal></td>
+<td><asp:LinkButton id="LnkBAdd" runat="server">新增</asp:LinkButton>
+ <asp:LinkButton id="LnkBModify" runat="server" Visible="false">修改</asp:LinkButton>
+ <asp:LinkButton id="LnkBDelete" runat="server">删除</asp:LinkButton></td>
+<td><asp:TextBox id="TextBox1" runat="server" Visible="false"></asp:TextBox><asp:Button id="BtnSearch" runat="server" Text="查询" Visible="false"></asp:Button></td>
+</tr></table>
+<asp:DataGrid id="DataArtList" runat="server" AutoGenerateColumns="False" Width="90%" CellPadding="3">
+<Columns>
+  <asp:BoundColumn DataField="ID" HeaderText="序号"></asp:BoundColumn>
+  <asp:TemplateColumn HeaderText="选择"><ItemTemplate><asp:CheckBox id="ChkSelect" runat="server" ToolTip='<%# DataBinder.Eval(Container, "DataItem.ID") %>'></asp:CheckBox></ItemTemplate></asp:TemplateColumn>
+  <asp:BoundColumn DataField="EvaluationGroupID" HeaderText="分组编号"></asp:BoundColumn>
+  <asp:BoundColumn DataField="EvaluationGroupName" HeaderText="分组名称"></asp:BoundColumn>
+  <asp:BoundColumn DataField="EInfo" HeaderText="说明"></asp:BoundColumn>
+  <asp:BoundColumn DataField="ShowID" HeaderText="排序"></asp:BoundColumn>
+  <asp:BoundColumn DataField="IP" HeaderText="IP"></asp:BoundColumn>
+  <asp:HyperLinkColumn Text="修改" DataNavigateUrlField="ID" DataNavigateUrlFormatString="EvaluationGroupManage.aspx?ID={0}" HeaderText="修改"></asp:HyperLinkColumn>
+</Columns>
+</asp:DataGrid>
+<asp:Literal id="LiteralFY" runat="server"></asp:Literal>
+<asp:Literal id="LitFc" runat="server"></asp:Literal>
+<asp:Literal id="LiteralScript" runat="server"></asp:Literal>
+</form>
+</body>
+</html>

@@ -1,0 +1,54 @@
+<%@ Page Language="vb" AutoEventWireup="false" CodeBehind="ScoreAdmin_ScoreList.aspx.vb" Inherits="PriteTec.ScoreAdmin_ScoreList" %>
+<html>
+<head><meta http-equiv="Content-Type" content="text/html; charset=utf-8"><title>成绩录入</title>
+<script src="/js/sky.js"></script>
+</head>
+<body>
+<form id="Form1" method="post" runat="server">
+<h3><asp:Literal id="LitTitle" runat="server">成绩录入：课程列表</asp:Literal></h3>
+<table width="90%" border="0"><tr><td>
+<asp:DropDownList id="DrpSearch" runat="server" AutoPostBack="True"><asp:ListItem Value="0">请选择院系</asp:ListItem></asp:DropDownList>
+<asp:DropDownList id="DrpBj" runat="server"><asp:ListItem Value="0">请选择班级</asp:ListItem></asp:DropDownList>
+<asp:DropDownList id="DropTerm" runat="server"></asp:DropDownList>
+<asp:DropDownList id="DrpType" runat="server">
+  <asp:ListItem Value="SkyCName">课程名称</asp:ListItem>
+  <asp:ListItem Value="SkyCID">课程编号</asp:ListItem>
+  <asp:ListItem Value="UserName">教师姓名</asp:ListItem>
+  <asp:ListItem Value="id">序号</asp:ListItem>
+</asp:DropDownList>
+<asp:TextBox id="TxtKeyWord" runat="server"></asp:TextBox>
+<asp:Button id="BtnSearchyx" runat="server" Text="查询"></asp:Button>
+</td></tr></table>
+<table width="90%" border="0"><tr>
+<td><asp:Literal id="LSelectAll" runat="server"></asp:Literal></td>
+<td align="right"><asp:LinkButton id="LnkBAdd" runat="server" Visible="False"></asp:LinkButton>
+ <asp:LinkButton id="LnkBModify" runat="server" Visible="False"></asp:LinkButton>
+ <asp:LinkButton id="LnkBDelete" runat="server" Visible="False"></asp:LinkButton></td>
+</tr></table>
+<asp:DataGrid id="DataArtList" runat="server" AutoGenerateColumns="False" Width="90%" CellPadding="3" BorderWidth="1">
+<HeaderStyle Font-Bold="True"></HeaderStyle>
+<Columns>
+<asp:BoundColumn DataField="ID" HeaderText="序号"></asp:BoundColumn>
+<asp:TemplateColumn HeaderText="选择"><ItemTemplate><asp:CheckBox id="ChkSelect" runat="server" ToolTip='<%# DataBinder.Eval(Container.DataItem, "ID") %>'></asp:CheckBox></ItemTemplate></asp:TemplateColumn>
+<asp:BoundColumn DataField="SkyCID" HeaderText="课程编号"></asp:BoundColumn>
+<asp:BoundColumn DataField="SkyCName" HeaderText="课程名称"></asp:BoundColumn>
+<asp:BoundColumn DataField="UserName" HeaderText="教师"></asp:BoundColumn>
+<asp:BoundColumn DataField="SkyTerm" HeaderText="学期"></asp:BoundColumn>
+<asp:BoundColumn DataField="SkyDID" HeaderText="院系"></asp:BoundColumn>
+<asp:BoundColumn DataField="SkyClass" HeaderText="班级"></asp:BoundColumn>
+<asp:ButtonColumn Text="成绩图表" CommandName="pic" HeaderText="图表"></asp:ButtonColumn>
+<asp:ButtonColumn Text="输入成绩" CommandName="admin" HeaderText="成绩"></asp:ButtonColumn>
+<asp:BoundColumn DataField="SkyClass" HeaderText="班级编号"></asp:BoundColumn>
+<asp:ButtonColumn Text="成绩排序" CommandName="sort" HeaderText="排序"></asp:ButtonColumn>
+</Columns>
+</asp:DataGrid>
+<asp:Literal id="LiteralFY" runat="server"></asp:Literal>
+<asp:Literal id="LitFc" runat="server"></asp:Literal>
+<asp:TextBox id="TxtSql" runat="server" Visible="False"></asp:TextBox>
+<asp:TextBox id="TextBox1" runat="server" Visible="False"></asp:TextBox><asp:Button id="BtnSearch" runat="server" Visible="False"></asp:Button>
+<asp:TextBox id="TxtPage" runat="server" Visible="False"></asp:TextBox><asp:Button id="BtnGo" runat="server" Visible="False"></asp:Button>
+<asp:LinkButton id="BtnFirst" runat="server" Visible="False"></asp:LinkButton><asp:LinkButton id="BtnPre" runat="server" Visible="False"></asp:LinkButton><asp:LinkButton id="BtnNext" runat="server" Visible="False"></asp:LinkButton><asp:LinkButton id="BtnLast" runat="server" Visible="False"></asp:LinkButton>
+<asp:Literal id="LiteralScript" runat="server"></asp:Literal>
+</form>
+</body>
+</html>
