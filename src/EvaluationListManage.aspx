@@ -11,11 +11,11 @@ function SkyModalDialog() {
     var r = window.showModalDialog(url, "", "dialogWidth:420px;dialogHeight:420px");
     if (r) f.txtDefault.value = r;
   } else {
-    var w = window.open(url, "SkyDetail", "width=420,height=420");
-    var timer = setInterval(function () {
-      try { if (w.returnValue) { f.txtDefault.value = w.returnValue; clearInterval(timer); } else if (w.closed) clearInterval(timer); }
-      catch (e) { clearInterval(timer); }
-    }, 20);
+    // Without showModalDialog the dialog opens in a frame of this page; its returnValue is read when it loads.
+    var fr = document.getElementById("SkyDetailFrame");
+    fr.style.display = "block";
+    fr.onload = function () { var r = fr.contentWindow.returnValue; if (r) { f.txtDefault.value = r; fr.style.display = "none"; } };
+    fr.src = url;
   }
   return false;
 }
@@ -53,6 +53,7 @@ function SkySubmit() {
 <tr><td colspan="2"><asp:Button id="btnSubmit" runat="server" Text="确认增加"></asp:Button></td></tr>
 </table>
 <asp:Literal id="LiteralScript" runat="server"></asp:Literal>
+<iframe id="SkyDetailFrame" style="display:none" width="420" height="420" frameborder="1"></iframe>
 </form>
 </body>
 </html>
