@@ -273,11 +273,14 @@ Public Class AdminCourseTests
     Public Sub AdministratorAddsADepartment()
         Dim Client As SiteClient = Site.LoginAdmin()
         Dim D As String = Unique()
+        Client.Get("/excel_score.aspx")
         Assert.Equal("增加院系信息成功!", AddDepartment(Client, "院系" & D, D))
         Dim R As String = Row(Client, "/Admin_Depart.aspx", IdOf("SkyDepartMent", "SkyDID='" & D & "'"))
         Assert.Equal(D, Cell(R, 2))
         Assert.Equal("院系" & D, Cell(R, 3))
         Assert.Equal("1", Cell(R, 4))
+        ' The department lists that other pages keep in Application show it at once.
+        Assert.Contains(">院系" & D & "</option>", Client.Get("/excel_score.aspx"))
     End Sub
 
     <Fact>

@@ -187,6 +187,14 @@ Public Class ScoreTests
     End Sub
 
     <Fact>
+    Public Sub CourseListNamesTheClassAfterAnotherPageLookedUpOneClass()
+        Dim Code As String = Seed(1, "Geo")
+        Dim Other As String = Seed(1, "Bio")
+        Site.LoginAdmin().Get("/report_ClassInfo.aspx?classID=" & Other)
+        Assert.Contains("班" & Code, Teacher(Code).Get("/ScoreAdmin_ScoreList.aspx"))
+    End Sub
+
+    <Fact>
     Public Sub StudentCannotOpenScoreEntry()
         Dim Code As String = Seed(1, "Sport")
         Dim Html As String = Site.Login("1", Code & "01", "p").Get("/ScoreAdmin_ScoreInfo.aspx?ID=1&a=" & Code & "1&g=" & Code)
