@@ -26,6 +26,8 @@ http {
     listen 127.0.0.1:$PORT;
     root $WEB_ROOT;
     index Index.aspx;
+    # The pages are UTF-8 (web.config); Mono leaves the charset out of Content-Type.
+    charset utf-8;
     location / {
       include /etc/nginx/fastcgi_params;
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;

@@ -11,6 +11,7 @@ Public Class SiteClient
     Private ReadOnly Cookies As New CookieContainer
     Public Html As String = ""
     Public Url As String = ""
+    Public ContentType As String = ""
 
     Public Sub New(ByVal Base As String)
         BaseUrl = Base
@@ -90,6 +91,7 @@ Public Class SiteClient
             Using Response As HttpWebResponse = Request.GetResponse()
                 Html = Read(Response)
                 Url = Response.ResponseUri.ToString
+                ContentType = Response.ContentType
             End Using
         Catch ex As WebException When ex.Response IsNot Nothing
             Throw New Exception(ex.Message & " " & Path & vbLf & Read(ex.Response), ex)

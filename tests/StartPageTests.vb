@@ -56,8 +56,11 @@ Public Class StartPageTests
 
     <Fact>
     Public Sub PageVisitedWithoutLoginSendsToTheLoginPage()
-        Dim Html As String = New SiteClient(Site.BaseUrl).Get("/admin/skyDefault.aspx")
+        Dim Client As New SiteClient(Site.BaseUrl)
+        Dim Html As String = Client.Get("/admin/skyDefault.aspx")
         Assert.Contains("/admin/skyLogin.aspx", Html)
+        ' The alert comes before any page markup: only the header tells the browser it is UTF-8.
+        Assert.Equal("text/html; charset=utf-8", Client.ContentType)
         Assert.DoesNotContain("学期管理", Html)
     End Sub
 
