@@ -34,8 +34,8 @@ function SkyClass2() {
 </tr></table>
 <table width="90%" border="0"><tr>
 <td><asp:Literal id="LSelectAll" runat="server"></asp:Literal></td>
-<td align="right"><asp:LinkButton id="LnkBAdd" runat="server"></asp:LinkButton>
- <asp:LinkButton id="LnkBModify" runat="server"></asp:LinkButton>
+<td align="right"><asp:LinkButton id="LnkBAdd" runat="server" Visible="False"></asp:LinkButton>
+ <asp:LinkButton id="LnkBModify" runat="server" Visible="False"></asp:LinkButton>
  <asp:LinkButton id="LnkBDelete" runat="server"></asp:LinkButton></td>
 </tr></table>
 <asp:DataGrid id="DataArtList" runat="server" AutoGenerateColumns="False" Width="90%" CellPadding="3" BorderWidth="1">

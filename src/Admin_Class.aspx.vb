@@ -184,6 +184,7 @@ Public Class Admin_Class
         End If
         If i = 0 Then
             SkyLog = "删除班级信息成功!"
+            Application("SkyClass") = Nothing
             Me.LiteralScript.Text = SkyToolAlertShowMess(SkyLog, Me.SkyToolCurrentUrl)
         Else
             SkyLog = "删除班级信息失败！"
@@ -213,6 +214,7 @@ Public Class Admin_Class
         I = SkyDataSQLOpr(Str1)
         If I = 0 Then
             SkyLog = "增加班级信息成功!"
+            Application("SkyClass") = Nothing
             Me.TxtSql.Text = ""
             LiteralScript.Text = SkyToolAlertShowMess(SkyLog, Me.SkyToolCurrentUrl)
         Else
@@ -247,6 +249,7 @@ Public Class Admin_Class
         If I = 0 Then
             Me.TxtSql.Text = ""
             SkyLog = "修改班级信息成功！"
+            Application("SkyClass") = Nothing
             LiteralScript.Text = SkyToolAlertMessage(SkyLog)
             ' Editing stays disabled until another row's modify command enables it again.
             Btn2.Enabled = False

@@ -22,7 +22,7 @@
 <table width="90%" border="0"><tr>
 <td><asp:Literal id="LSelectAll" runat="server"></asp:Literal></td>
 <td align="right"><asp:LinkButton id="LnkBAdd" runat="server"></asp:LinkButton>
- <asp:LinkButton id="LnkBModify" runat="server"></asp:LinkButton>
+ <asp:LinkButton id="LnkBModify" runat="server" Visible="False"></asp:LinkButton>
  <asp:LinkButton id="LnkBDelete" runat="server"></asp:LinkButton></td>
 </tr></table>
 <asp:DataGrid id="DataArtList" runat="server" AutoGenerateColumns="False" Width="90%" CellPadding="3" BorderWidth="1">

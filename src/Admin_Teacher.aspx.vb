@@ -212,6 +212,7 @@ Public Class Admin_Teacher
             n = SkyDataSQLOpr(sty)
             If n = 0 Then
                 SkyLog = "删除教师信息成功!"
+                Application("SkyTeacher") = Nothing
                 LiteralScript.Text = CType(SkyToolAlertShowMess(SkyLog, SkyToolCurrentUrl()), String) '输出提示信息
             Else
                 SkyLog = "删除教师信息失败！"
@@ -361,6 +362,7 @@ Public Class Admin_Teacher
                 Response.Write(Sql)
             End If
         Next
+        Application("SkyTeacher") = Nothing
         '组合提示信息
         str = "更新教师信息提示\n"
         str = str & "共更新教师信息〖" & CType(SqlOK + SqlNo, String) & "〗条\n"

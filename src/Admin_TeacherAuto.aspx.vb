@@ -116,6 +116,7 @@ Partial Public Class Admin_TeacherAuto
             End If
             MessAll = MessAll & SkyLIDUser(J) & SkyLInfo(J) & " "
         Next
+        Application("SkyTeacher") = Nothing
 
         Dim SkyMess As String = "系统提示 增加" & SkyUserAdd(5) & "个教师信息!\n成功数量:" & SuccNum.ToString & _
                     "人 失败数量:" & ErrNum.ToString & "人\n学号分别是:\n" & MessAll & ""

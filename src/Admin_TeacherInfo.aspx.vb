@@ -264,6 +264,7 @@ Public Class Admin_TeacherInfo
                 Response.End()
             End If
         End If
+        Application("SkyTeacher") = Nothing
         SkyLog = "教师信息编辑"
         SkyLogInfo(SkyLog, BeLeveLog)
         LiteralScript.Text = SkyToolAlertShowMess(BeLeveLog, "Admin_Teacher.aspx")

@@ -309,7 +309,9 @@ Partial Public Class ExamPapersInfo
                                                  SValues(19), "')")
             Dim IRowInserted As Integer = SkyDataSQLOpr(SValueSQL)
             If IRowInserted = 0 Then
-                LiteralScript.Text = SkyToolAlertShowMess("恭喜您，增加试卷信息成功！", "ExamPapers.aspx")
+                Dim JumpURL As String = "exampaperscourse.aspx"
+                If Session(SkyUserType) = 3 Then JumpURL = "exampapers.aspx"
+                LiteralScript.Text = SkyToolAlertShowMess("恭喜您，增加试卷信息成功！", JumpURL)
             Else
                 SkyShowMessage("对不起，增加试卷信息失败，请检查数据！")
                 Exit Sub

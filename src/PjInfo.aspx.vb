@@ -92,9 +92,12 @@ Public Class PjInfo
         Dim ArrField(4) As String
         '***************************
         Dim TName As String = "SkyContent"
-        ArrField(1) = "Select Count(*) From " & TName & " Where SkyType=1"
+        '评价人的指标：教师 SkyType=2，学生 SkyType=1
+        Dim SkyType As String = "1"
+        If Session(SkyUserType) = 2 Then SkyType = "2"
+        ArrField(1) = "Select Count(*) From " & TName & " Where SkyType=" & SkyType
         '----------------------接收关键字-----------------
-        ArrField(2) = "Select * From " & TName & " Where SkyType=1 Order by ShowID Asc"
+        ArrField(2) = "Select * From " & TName & " Where SkyType=" & SkyType & " Order by ShowID Asc"
         '-------------------------------------------------
         Dim ds As Data.DataSet = SkyDataCreateDs(ArrField(2), TName)
         Dim ArrStr As String = ""

@@ -231,6 +231,7 @@ Public Class TeacherInfoM
                 Response.End()
             End If
         End If
+        Application("SkyTeacher") = Nothing
         Call SkyLogInfo("教师信息修改", "info=" & Info.ToString)
         LiteralScript.Text = Me.SkyToolAlertShowMess(Info, SkyToolCurrentUrl())
     End Sub

@@ -57,10 +57,10 @@ Public Class pjAdmin_Grade
         '======修改=========
         If e.CommandName.ToLower = "modify" Then
             Me.TxtNote.ToolTip = sArgument
-            Me.TxtNum.Text = CType(e.Item.Cells(2), TableCell).Text.ToString()
-            Me.TxtGrade.Text = CType(e.Item.Cells(3), TableCell).Text.ToString
-            Me.TxtNote.Text = CType(e.Item.Cells(4), TableCell).Text.ToString()
-            Me.TxtIMG.Text = CType(e.Item.Cells(5), TableCell).Text.ToString()
+            Me.TxtNum.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(2), TableCell).Text).Trim(ChrW(160))
+            Me.TxtGrade.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(3), TableCell).Text).Trim(ChrW(160))
+            Me.TxtNote.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(4), TableCell).Text).Trim(ChrW(160))
+            Me.TxtIMG.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(5), TableCell).Text).Trim(ChrW(160))
             Me.Btn1.Text = "确认修改"
         End If
 

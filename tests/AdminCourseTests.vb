@@ -398,6 +398,36 @@ Public Class AdminCourseTests
         Assert.Equal(Site.Sql("Select Count(*) From SkyClass;"), Regex.Match(Client.Html, "共有 (\d+) 条记录").Groups(1).Value)
     End Sub
 
+    <Fact>
+    Public Sub ScoreListNamesAClassAddedOrRenamedAfterTheListWasShown()
+        Dim Client As SiteClient = Site.LoginAdmin()
+        Dim D As String = Unique()
+        AddDepartment(Client, "系" & D, D)
+        Site.Sql("Insert Into SkyCourse (SkyCID, SkyCName, SkyTerm, SkyDID, SkyClass) Values ('" & D & "', '课" & D & "', '1', '" & D & "', '" & D & "01');")
+        Dim Search() As String = {"DrpSearch", "0", "DrpBj", "0", "DropTerm", "1", "DrpType", "SkyCName", "TxtKeyWord", "课" & D, "BtnSearchyx", "查询"}
+        Client.Get("/ScoreAdmin_ScoreList.aspx")
+        Assert.Contains("title=""" & D & "01""></td>", Client.Post("/ScoreAdmin_ScoreList.aspx", Search))
+        AddClass(Client, D, "班" & D, D & "01")
+        Client.Get("/ScoreAdmin_ScoreList.aspx")
+        Assert.Contains("title=""" & D & "01"">班" & D & "</td>", Client.Post("/ScoreAdmin_ScoreList.aspx", Search))
+        Send(Client, Commands(Row(Client, "/Admin_Class.aspx", IdOf("SkyClass", "SkyCID='" & D & "01'")))(0))
+        Send(Client, "", "TxtTerm2", "新班" & D, "Btn2", "修改")
+        Client.Get("/ScoreAdmin_ScoreList.aspx")
+        Assert.Contains("title=""" & D & "01"">新班" & D & "</td>", Client.Post("/ScoreAdmin_ScoreList.aspx", Search))
+    End Sub
+
+    ' The header's 新增 and 修改 links have no handler; the forms and each row's own link do the work.
+    <Fact>
+    Public Sub ListsOfferNoHeaderLinksThatNothingHandles()
+        Dim Client As SiteClient = Site.LoginAdmin()
+        For Each Page As String In {"/Admin_Term.aspx", "/Admin_Depart.aspx", "/Admin_Class.aspx", "/Admin_CourseType.aspx", "/Admin_Course.aspx"}
+            Dim Html As String = Client.Get(Page)
+            Assert.Contains("id=""LnkBDelete""", Html)
+            Assert.DoesNotContain("id=""LnkBModify""", Html)
+            Assert.Equal(Page = "/Admin_CourseType.aspx" OrElse Page = "/Admin_Course.aspx", Html.Contains("id=""LnkBAdd"""))
+        Next
+    End Sub
+
 #End Region
 
 #Region "课程类型"

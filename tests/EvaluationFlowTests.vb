@@ -1,8 +1,9 @@
 Imports System.Text.RegularExpressions
 
-'The teaching evaluation as a whole: the administrator sets criteria, grade bands, an indicator group
-'and an indicator; two students and a teacher evaluate a course; the result pages show the sums,
-'averages, grade bands and charts computed from those answers.
+'The teaching evaluation as a whole: the administrator sets the teachers' criteria, grade bands, an
+'indicator group and an indicator; two students (on the criteria the site ships) and a teacher (on
+'the teachers' criteria) evaluate a course; the result pages show the sums, averages, grade bands and
+'charts computed from those answers.
 <Collection("Site")>
 Public Class EvaluationFlowTests
 
@@ -27,26 +28,28 @@ Public Class EvaluationFlowTests
         EvaluationSite.AddGrade(Admin, "合格" & U, "10", "评语合格" & U)
         Assert.Contains("合格" & U, Admin.Html)
         EvaluationSite.AddGroup(Admin, "G" & U, "教学态度" & U)
-        EvaluationSite.AddIndicator(Admin, "1", EvaluationSite.TypeStudent, "G" & U, "E" & U, "备课" & U, "1", "10#8#6", "1", "20")
+        EvaluationSite.AddIndicator(Admin, "1", EvaluationSite.TypeStudent, "G" & U, "E" & U, "备课" & U, "1", "20#12#8", "1", "20")
         Assert.Contains("增加指标成功", Admin.Html)
 
         '学生甲从评价入口评价，学生乙从课程评价列表评价，同行教师也评价
         Dim Student1 As SiteClient = Site.Login("1", EvaluationSite.Student1, "pw")
         Student1.Get("/TeacherPjrk.aspx")
         Student1.PostBack(EvaluationSite.RowTarget(Student1.Html, Course))
-        EvaluationSite.Evaluate(Student1, 10, 15)
+        EvaluationSite.Evaluate(Student1, 20, 12)
         Assert.Contains("评价信息成功输入到数据库", Student1.Html)
         Dim Student2 As SiteClient = Site.Login("1", EvaluationSite.Student2, "pw")
         Student2.Get("/PjList.aspx")
         Student2.PostBack(EvaluationSite.RowTarget(Student2.Html, Course))
-        EvaluationSite.Evaluate(Student2, 6, 20)
-        Assert.Contains("您给的成绩是：26分", Student2.Html)
+        EvaluationSite.Evaluate(Student2, 8, 16)
+        Assert.Contains("您给的成绩是：24分", Student2.Html)
         Dim Peer As SiteClient = Site.Login("2", "DEV7T02", "pw")
         Peer.Get("/PjList.aspx")
         Assert.Contains("教师评价", Peer.Html)
         Peer.PostBack(EvaluationSite.RowTarget(Peer.Html, Course))
-        EvaluationSite.Evaluate(Peer, 8, 10)
-        Assert.Contains("您给的成绩是：18分", Peer.Html)
+        Assert.Contains("教学设计" & U, Peer.Html)
+        Assert.DoesNotContain("备课充分，讲课认真，按时上下课", Peer.Html)
+        EvaluationSite.Evaluate(Peer, 20)
+        Assert.Contains("您给的成绩是：20分", Peer.Html)
         '没有页面写入各指标的编号（DetailIDGroup）：学生的第一项分值算作指标 E 的投票
         Site.Sql("Update SkyTeacherCorse Set DetailIDGroup='E" & U & "' Where SkyCID='" & Course & "' And InUserType=1;")
 
@@ -58,47 +61,47 @@ Public Class EvaluationFlowTests
         Assert.Contains("/TeacherCxjgInfo.aspx?ID=", Owner.Url)
         Dim Card As String = Owner.Html
         Assert.Contains(EvaluationSite.TeacherName, Card)
-        Assert.Contains("<span id=""StudentTotal"">51</span>", Card)
+        Assert.Contains("<span id=""StudentTotal"">56</span>", Card)
         Assert.Contains("<span id=""StudentCount"">2</span>", Card)
-        Assert.Contains("<span id=""StudentAverage"">25.50</span>", Card)
+        Assert.Contains("<span id=""StudentAverage"">28.00</span>", Card)
         Assert.Contains("<span id=""StudentGrade"">优秀" & U & " 分数线:25</span>", Card)
         Assert.Contains("评语优秀" & U, Card)
-        Assert.Contains("<span id=""TeacherTotal"">18</span>", Card)
+        Assert.Contains("<span id=""TeacherTotal"">20</span>", Card)
         Assert.Contains("<span id=""TeacherCount"">1</span>", Card)
-        Assert.Contains("<span id=""TeacherAverage"">18.00</span>", Card)
+        Assert.Contains("<span id=""TeacherAverage"">20.00</span>", Card)
         Assert.Contains("<span id=""TeacherGrade"">合格" & U & " 分数线:10</span>", Card)
 
         '全部评价记录，其中一条的各项分值与图表
         Assert.Contains("TeacherCxjgList.aspx?a=" & Course, Card)
         Owner.Get("/TeacherCxjgList.aspx?a=" & Course)
-        Assert.Contains("10*15", Owner.Html)
-        Assert.Contains("6*20", Owner.Html)
-        Assert.Contains("8*10", Owner.Html)
+        Assert.Contains("<td>32</td><td>20*12*0*0*0</td>", Owner.Html)
+        Assert.Contains("<td>24</td><td>8*16*0*0*0</td>", Owner.Html)
+        Assert.Contains("<td>20</td><td>20</td>", Owner.Html)
         Dim Record As String = Site.Sql("Select ID From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserID='" & EvaluationSite.Student1 & "';")
         Dim Display As String = Owner.Get("/TeacherCxjgDisplay.aspx?ID=" & Record)
-        Assert.Contains("<td>备课充分七</td><td>10</td>", Display)
-        Assert.Contains("<td>讲解清楚七</td><td>15</td>", Display)
+        Assert.Contains("<td>备课充分，讲课认真，按时上下课</td><td>20</td>", Display)
+        Assert.Contains("<td>内容充实，重点突出，联系实际</td><td>12</td>", Display)
         Assert.Contains("src=""data:image/png;base64,", Display)
         Record = Site.Sql("Select ID From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserType=2;")
-        Assert.Contains("<td>教学设计" & U & "</td><td>8</td>", Owner.Get("/TeacherCxjgDisplay.aspx?ID=" & Record))
+        Assert.Contains("<td>教学设计" & U & "</td><td>20</td>", Owner.Get("/TeacherCxjgDisplay.aspx?ID=" & Record))
 
         '本学期汇总：学生平均分、教师平均分、按权重的综合得分，和图表；打印页相同
         Dim Weights() As String = Site.Sql("Select SgStudent, SgTeacher From SkyAdmin Order By ID Limit 1;").Split("|"c)
-        Dim Overall As String = String.Format("{0:0.00}", (25.5 * CDbl(Weights(0)) + 18 * CDbl(Weights(1))) / 100)
-        Dim Row As String = "title=""总分:51/人数:2"">25.50</td><td title=""总分:18/人数:1"">18.00</td><td title=""[^""]*"">" & Regex.Escape(Overall) & "</td>"
+        Dim Overall As String = String.Format("{0:0.00}", (28 * CDbl(Weights(0)) + 20 * CDbl(Weights(1))) / 100)
+        Dim Row As String = "title=""总分:56/人数:2"">28.00</td><td title=""总分:20/人数:1"">20.00</td><td title=""[^""]*"">" & Regex.Escape(Overall) & "</td>"
         Admin.Get("/TeacherCxjgImages.aspx")
         Assert.Matches(Row, Admin.Html)
         Assert.Contains("src=""data:image/png;base64,", Admin.Html)
         Admin.PostBack(EvaluationSite.RowTarget(Admin.Html, Course))
         Assert.Contains("&c=" & EvaluationSite.Teacher & "&", Admin.Url)
-        Assert.Contains("<span id=""StudentAverage"">25.50</span>", Admin.Html)
+        Assert.Contains("<span id=""StudentAverage"">28.00</span>", Admin.Html)
         Assert.Contains(EvaluationSite.TeacherName, Admin.Html)
         Admin.Get("/Sky.TeacherCxjgPrint.aspx")
         Admin.Post("/Sky.TeacherCxjgPrint.aspx", "DropTerm", "0", "BtnKC", "统计")
         Assert.Matches(Row, Admin.Html)
         Admin.PostBack(EvaluationSite.RowTarget(Admin.Html, Course))
         Assert.Contains("&c=" & EvaluationSite.Teacher & "&", Admin.Url)
-        Assert.Contains("<span id=""TeacherAverage"">18.00</span>", Admin.Html)
+        Assert.Contains("<span id=""TeacherAverage"">20.00</span>", Admin.Html)
 
         '单项分析：学生对指标 E 的投票分布
         EvaluationSite.GetFrom(Site, Admin, "/TeacherSingleAnalysis.aspx?cID=" & Course & "&cName=" & Course & "&sType=student", Site.BaseUrl & "/TeacherCxjg.aspx")
@@ -106,9 +109,9 @@ Public Class EvaluationFlowTests
         Dim Finish As Integer = Admin.Html.IndexOf("投票人数", Admin.Html.IndexOf("投票人数", Start) + 1)
         Dim Votes As String = Admin.Html.Substring(Start, If(Finish < 0, Admin.Html.Length, Finish) - Start)
         Assert.Contains("投票人数:[2]人", Votes)
-        Assert.Contains("投[10]分  计[1]人", Votes)
-        Assert.Contains("投[8]分  计[0]人", Votes)
-        Assert.Contains("投[6]分  计[1]人", Votes)
+        Assert.Contains("投[20]分  计[1]人", Votes)
+        Assert.Contains("投[12]分  计[0]人", Votes)
+        Assert.Contains("投[8]分  计[1]人", Votes)
         Assert.Contains("教学态度" & U, Admin.Html)
         Admin.PostBack("btnReturn")
         Assert.EndsWith("/TeacherCxjg.aspx", Admin.Url)

@@ -190,6 +190,7 @@ Public Class EvaluationTests
         Admin.Get("/pjAdmin_Grade.aspx")
         Admin.PostBack(EvaluationSite.RowTarget(Admin.Html, "等级" & U))
         Assert.Contains("value=""950""", Admin.Html)
+        Assert.DoesNotMatch("<input[^>]*nbsp;[^>]*name=""TxtIMG""", Admin.Html)
         Admin.Post("/pjAdmin_Grade.aspx", "TxtGrade", "改级" & U, "TxtNum", "960", "TxtNote", "说明" & U, "TxtIMG", "/img/" & U & ".gif", "Btn1", "确认修改")
         Assert.Contains("修改等级成功", Admin.Html)
         Assert.Contains("改级" & U, Admin.Html)
@@ -256,9 +257,10 @@ Public Class EvaluationTests
         Student.PostBack(EvaluationSite.RowTarget(Student.Html, Course))
         Assert.Contains("/PjInfo.aspx?ID=", Student.Url)
         Assert.Contains(EvaluationSite.TeacherName, Student.Html)
-        EvaluationSite.Evaluate(Student, 10, 20)
-        Assert.Contains("您给的成绩是：30分", Student.Html)
-        Assert.Equal("10*20|30|1|" & EvaluationSite.Teacher, Site.Sql("Select SkyCorse, SkyCorseInt, InUserType, UserID From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserID='" & EvaluationSite.Student1 & "';"))
+        Assert.Contains("备课充分，讲课认真，按时上下课", Student.Html)
+        EvaluationSite.Evaluate(Student, 20, 8)
+        Assert.Contains("您给的成绩是：28分", Student.Html)
+        Assert.Equal("20*8*0*0*0|28|1|" & EvaluationSite.Teacher, Site.Sql("Select SkyCorse, SkyCorseInt, InUserType, UserID From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserID='" & EvaluationSite.Student1 & "';"))
 
         Student.Get("/PjList.aspx")
         Student.PostBack(EvaluationSite.RowTarget(Student.Html, Course))
@@ -272,10 +274,10 @@ Public Class EvaluationTests
         Student.Get("/TeacherPjrk.aspx")
         Student.PostBack(EvaluationSite.RowTarget(Student.Html, Course))
         Assert.Contains("/TeacherPjrkInfo.aspx?ID=", Student.Url)
-        EvaluationSite.Evaluate(Student, 8, 15)
+        EvaluationSite.Evaluate(Student, 16, 4)
         Assert.Contains("评价信息成功输入到数据库", Student.Html)
         Assert.Contains("window.location='TeacherPjrk.aspx'", Student.Html)
-        Assert.Equal("8*15|23", Site.Sql("Select SkyCorse, SkyCorseInt From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserID='" & EvaluationSite.Student2 & "';"))
+        Assert.Equal("16*4*0*0*0|20", Site.Sql("Select SkyCorse, SkyCorseInt From SkyTeacherCorse Where SkyCID='" & Course & "' And InUserID='" & EvaluationSite.Student2 & "';"))
         Student.Get("/TeacherPjrk.aspx")
         Student.PostBack(EvaluationSite.RowTarget(Student.Html, Course))
         Assert.Contains("您已经评价过了，不能在评价了", Student.Html)
@@ -350,6 +352,20 @@ Public Class EvaluationTests
     End Sub
 
     <Fact>
+    Public Sub ResultsNameATeacherAddedAfterTheyWereFirstShown()
+        Dim Admin As SiteClient = Site.LoginAdmin()
+        EvaluationSite.AddCourse("名单课")
+        Admin.Get("/TeacherCxjgImages.aspx")
+        Dim Number As String = "T" & EvaluationSite.Unique().Substring(1)
+        Admin.Get("/Admin_TeacherInfo.aspx")
+        Admin.Post("/Admin_TeacherInfo.aspx", "DrpSearch", "0", "TxtAddNum", Number, "TextBox2", "新老师" & Number, "BtnOk", "确认增加")
+        Assert.Contains("增加" & Number & "成功", Admin.Html)
+        Site.Sql("Insert Into SkyCourse (SkyCID, SkyCName, UserID, UserName, SkyTerm, SkyDID, SkyClass) Values ('K" & Number & "', '新课', '" & Number & "', '', " &
+                 "Coalesce((Select ID From SkyTerm Where SkyMain=1), 1), 'DEV7D', '" & EvaluationSite.ClassID & "');")
+        Assert.Contains(">新老师" & Number & "</td>", Admin.Get("/TeacherCxjgImages.aspx"))
+    End Sub
+
+    <Fact>
     Public Sub DeletingWithoutChoosingARecordAsksForOne()
         Dim Admin As SiteClient = Site.LoginAdmin()
         Admin.Get("/TeacherDetailInfo.aspx")
@@ -369,8 +385,6 @@ Friend Module EvaluationSite
     Public Const Student1 As String = "DEV7S01"
     Public Const Student2 As String = "DEV7S02"
     Public Const ClassID As String = "DEV7C"
-    Public CriterionA As String
-    Public CriterionB As String
     Private Prepared As Boolean
     Private TheSite As SiteFixture
 
@@ -379,10 +393,7 @@ Friend Module EvaluationSite
         SyncLock GetType(EvaluationSite)
             TheSite = Site
             If Not Prepared Then
-                Site.Sql("Insert Into SkyCourseType (CourseTypeID, CourseTypeName, ShowID) Values ('" & TypeStudent & "', '学生指标类型', 71), ('" & TypeTeacher & "', '教师指标类型', 72), ('" & TypeEmpty & "', '空指标类型', 73);" &
-                         "Insert Into SkyContent (ScMain, SContent1, ShowID, SScore1, SScore2, SScore3, SkyType) Values ('态度', '备课充分七', 1, 10, 8, 6, 1), ('方法', '讲解清楚七', 2, 20, 15, 10, 1);")
-                CriterionA = Site.Sql("Select ID From SkyContent Where SContent1='备课充分七';")
-                CriterionB = Site.Sql("Select ID From SkyContent Where SContent1='讲解清楚七';")
+                Site.Sql("Insert Into SkyCourseType (CourseTypeID, CourseTypeName, ShowID) Values ('" & TypeStudent & "', '学生指标类型', 71), ('" & TypeTeacher & "', '教师指标类型', 72), ('" & TypeEmpty & "', '空指标类型', 73);")
                 Prepared = True
             End If
             Site.Sql("Insert Into SkyDepartMent (SkyDepart, SkyDID, ShowID) Select '评价系', 'DEV7D', 71 Where Not Exists (Select * From SkyDepartMent Where SkyDID='DEV7D');" &
@@ -439,11 +450,15 @@ Friend Module EvaluationSite
         Admin.Post("/pjAdmin_Grade.aspx", "TxtGrade", Grade, "TxtNum", Num, "TxtNote", Info, "TxtIMG", "", "Btn1", "确认增加")
     End Sub
 
-    '在评价表上给两项评价内容打分并提交（表单里的 TextBoxN 是全部评价内容的编号）
-    Public Sub Evaluate(ByVal Client As SiteClient, ByVal ScoreA As Integer, ByVal ScoreB As Integer)
+    '在评价表上依次给各项评价内容打分，其余各项 0 分，并提交（表单里的 TextBoxN 是全部评价内容的编号）
+    Public Sub Evaluate(ByVal Client As SiteClient, ByVal ParamArray Scores() As Integer)
         Dim IDs As String = Regex.Match(Client.Html, "value=""([^""]*)"" name=""TextBoxN""").Groups(1).Value
-        Assert.Equal(CriterionA & "*" & CriterionB, IDs)
-        Client.Post(New Uri(Client.Url).PathAndQuery, "TextBoxN", IDs, "rad" & CriterionA, ScoreA.ToString, "rad" & CriterionB, ScoreB.ToString, "BtnSave", "提交评价")
+        Dim Fields As New List(Of String)({"TextBoxN", IDs, "BtnSave", "提交评价"})
+        Dim Items() As String = IDs.Split("*"c)
+        For I As Integer = 0 To Items.Length - 1
+            Fields.AddRange({"rad" & Items(I), If(I < Scores.Length, Scores(I), 0).ToString})
+        Next
+        Client.Post(New Uri(Client.Url).PathAndQuery, Fields.ToArray)
     End Sub
 
     '表格中含有 Text 的那一行里第一个回发控件（LinkButton / ButtonColumn）的名称

@@ -451,6 +451,14 @@ INSERT INTO SkyExamType (ID, TName, IsMulTi) VALUES
 
 INSERT INTO SkyRoom (RoomName, ShowID) VALUES ('未指定', 0);
 
+-- The students' evaluation criteria (SkyType 1); pjAdmin_Teacher keeps the teachers' (SkyType 2).
+INSERT INTO SkyContent (SContent1, ShowID, SScore1, SScore2, SScore3, SScore4, SScore5, SScore6, SkyType) VALUES
+  ('备课充分，讲课认真，按时上下课', 1, 20, 16, 12, 8, 4, 0, 1),
+  ('内容充实，重点突出，联系实际', 2, 20, 16, 12, 8, 4, 0, 1),
+  ('方法得当，启发思考，答疑耐心', 3, 20, 16, 12, 8, 4, 0, 1),
+  ('课堂秩序良好，关心学生', 4, 20, 16, 12, 8, 4, 0, 1),
+  ('学生掌握所学知识，能力得到提高', 5, 20, 16, 12, 8, 4, 0, 1);
+
 INSERT INTO SkyCourseType (CourseTypeID, CourseTypeName, CourseTypeInfo, ShowID, IP)
 VALUES ('1001', '默认课程类型', '课程没有指定类型时使用', 0, '');
 
