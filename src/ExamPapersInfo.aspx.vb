@@ -259,6 +259,9 @@ Partial Public Class ExamPapersInfo
         End If
         '显示总的成绩
         TxtScore.Text = SValues(17)
+        '保存后转到的试卷列表：管理员为全部试卷，其他为本人课程的试卷
+        Dim JumpURL As String = "exampaperscourse.aspx"
+        If Session(SkyUserType) = 3 Then JumpURL = "exampapers.aspx"
         Dim SValueSQL As String
         If SValue = "" Then
             Dim SValueSplit As String() = SValues(3).Split(SkyExamDot)
@@ -309,8 +312,6 @@ Partial Public Class ExamPapersInfo
                                                  SValues(19), "')")
             Dim IRowInserted As Integer = SkyDataSQLOpr(SValueSQL)
             If IRowInserted = 0 Then
-                Dim JumpURL As String = "exampaperscourse.aspx"
-                If Session(SkyUserType) = 3 Then JumpURL = "exampapers.aspx"
                 LiteralScript.Text = SkyToolAlertShowMess("恭喜您，增加试卷信息成功！", JumpURL)
             Else
                 SkyShowMessage("对不起，增加试卷信息失败，请检查数据！")
@@ -332,12 +333,6 @@ Partial Public Class ExamPapersInfo
             Dim IRowUpdate As Integer = SkyDataSQLOpr(SValueSQL)
             If IRowUpdate = 0 Then
                 '修改完毕
-                Dim JumpURL As String
-                If Session(SkyUserType) = 3 Then
-                    JumpURL = "exampapers.aspx"
-                Else
-                    JumpURL = "exampaperscourse.aspx"
-                End If
                 LiteralScript.Text = SkyToolAlertShowMess("恭喜您，修改试卷信息成功！", JumpURL)
             Else
                 SkyShowMessage("对不起，修改试卷信息失败，请检查数据！")

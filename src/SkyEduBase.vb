@@ -1094,9 +1094,10 @@ Public Class PriteTecSoft
         Return ltsk
     End Function
 
-    'DataGrid 常用函数   ' 不使用PageSize属性
-    '注意使用。Rows() 里面为TR 
-    '直接以如下形式输入e即可
+    '单元格的文字为HTML（空单元格为&nbsp;），取其解码后的文字
+    Public Function SkyToolCellText(ByVal Cell As TableCell) As String
+        Return HttpUtility.HtmlDecode(Cell.Text).Trim(ChrW(160))
+    End Function
     '绑定以后合并一列中相邻的相同单元格
     Public Sub SkyToolDataGridGroupRows(ByVal Grid As DataGrid, ByVal Col As Integer)
         Dim First As TableCell = Nothing
@@ -1110,6 +1111,9 @@ Public Class PriteTecSoft
             End If
         Next
     End Sub
+    'DataGrid 常用函数   ' 不使用PageSize属性
+    '注意使用。Rows() 里面为TR 
+    '直接以如下形式输入e即可
     Public Function SkyToolColorChange(ByRef e As System.Web.UI.WebControls.DataGridItemEventArgs)
         If e.Item.ItemIndex < 0 Then
         Else
@@ -3303,8 +3307,7 @@ Public Class PriteTecSoft
                             If ASkyStr = "课程编号" Or ASkyStr = "学生学号" Or ASkyStr = "学生编号" Or ASkyStr = "教师编号" Then
                                 ApplicationP.Cells(IR + 2, IC).NumberFormat = "@"
                             End If
-                            '单元格文字为HTML（空单元格为&nbsp;），写入Excel前解码
-                            STstr = HttpUtility.HtmlDecode(DT.Items(IR).Cells(II).Text.ToString).Trim(ChrW(160))
+                            STstr = SkyToolCellText(DT.Items(IR).Cells(II))
                             ApplicationP.Cells(IR + 2, IC) = SkyToolDBNull(STstr)
                         End If
                     End If

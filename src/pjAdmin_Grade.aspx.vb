@@ -57,10 +57,10 @@ Public Class pjAdmin_Grade
         '======修改=========
         If e.CommandName.ToLower = "modify" Then
             Me.TxtNote.ToolTip = sArgument
-            Me.TxtNum.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(2), TableCell).Text).Trim(ChrW(160))
-            Me.TxtGrade.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(3), TableCell).Text).Trim(ChrW(160))
-            Me.TxtNote.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(4), TableCell).Text).Trim(ChrW(160))
-            Me.TxtIMG.Text = HttpUtility.HtmlDecode(CType(e.Item.Cells(5), TableCell).Text).Trim(ChrW(160))
+            Me.TxtNum.Text = SkyToolCellText(e.Item.Cells(2))
+            Me.TxtGrade.Text = SkyToolCellText(e.Item.Cells(3))
+            Me.TxtNote.Text = SkyToolCellText(e.Item.Cells(4))
+            Me.TxtIMG.Text = SkyToolCellText(e.Item.Cells(5))
             Me.Btn1.Text = "确认修改"
         End If
 
