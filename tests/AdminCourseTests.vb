@@ -109,11 +109,6 @@ Public Class AdminCourseTests
         Return Regex.Match(RowHtml, "name=""([^""]*ChkSelect)""").Groups(1).Value
     End Function
 
-    '页面弹出的提示文字（window.alert）
-    Private Shared Function Alert(ByVal Html As String) As String
-        Return Regex.Match(Html, "window\.alert\('lanvevan教务管理系统提示您:(.*?)'\);").Groups(1).Value
-    End Function
-
     Private Shared Function Cell(ByVal RowHtml As String, ByVal Index As Integer) As String
         Return Regex.Matches(RowHtml, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline)(Index).Groups(1).Value
     End Function

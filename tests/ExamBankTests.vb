@@ -21,10 +21,6 @@ Public Class ExamBankTests
         Return (Threading.Interlocked.Increment(Counter) + 100).ToString & (DateTime.Now.Ticks Mod 1000000).ToString("000000")
     End Function
 
-    Private Shared Function Alert(ByVal Html As String) As String
-        Return Regex.Match(Html, "window\.alert\('[^:]*:([^']*)'\)").Groups(1).Value
-    End Function
-
     '经页面增加题库大类，返回其编号
     Private Function NewTopSort(ByVal Admin As SiteClient, ByVal Name As String) As String
         Admin.Get("/School_ExamSort.aspx")

@@ -14,10 +14,6 @@ Public Class ExamFlowTests
         Site = Fixture
     End Sub
 
-    Private Shared Function Alert(ByVal Html As String) As String
-        Return Regex.Match(Html, "window\.alert\('[^:]*:([^']*)'\)").Groups(1).Value
-    End Function
-
     '题库大类及其子分类（School_ExamSort、ExamSortSmall），返回子分类编号
     Private Function NewSubSort(ByVal Admin As SiteClient, ByVal Name As String) As String
         Admin.Get("/School_ExamSort.aspx")

@@ -84,10 +84,6 @@ Public Class ExcelReportTests
         Return Regex.Match(Html, "__doPostBack\(&#39;([^&]+)&#39;,&#39;&#39;\)"">" & Header & "</a>").Groups(1).Value
     End Function
 
-    Private Shared Function AlertOf(ByVal Html As String) As String
-        Return Regex.Match(Html, "window\.alert\('[^:]*:([^']*)'\)").Groups(1).Value
-    End Function
-
     '成绩页：选院系、班级（课程随之列出）。院系下拉取自缓存，本组院系不在其中时把班级移到列出的第一个院系
     Private Function OpenScorePage(ByVal Client As SiteClient, ByVal N As String) As String
         Client.Get("/excel_score.aspx")
@@ -128,11 +124,11 @@ Public Class ExcelReportTests
         OpenScorePage(Client, N)
         Dim Import() As String = {"DrpTerm", "1", "DrpYx", Depart, "DrpClass", "C" & N & "A", "DrpCoruse", "K" & N & "B", "TxtExcel", "/Upload/Excel/数据结构" & N & "学生成绩表.xls", "BtnOk", "导入成绩"}
         Client.Post("/excel_score.aspx", Import)
-        Assert.Equal("更新数据[2] 条，其中成功入库[2] 条,没有入库[0] 条。", AlertOf(Client.Html))
+        Assert.Equal("更新数据[2] 条，其中成功入库[2] 条,没有入库[0] 条。", Alert(Client.Html))
         Assert.Equal("1|" & Depart & "|C" & N & "A|操作系统" & N & "|张一|80.0|84.5", Site.Sql("Select SkyTerm, SkyDID, SkyClass, SkyCName, UserName, ScorePs, ScoreZH From SkyScore Where SkyCID='K" & N & "B' And UserID='S" & N & "1';"))
         '该课程已有这些学生的成绩：不再入库
         Client.Post("/excel_score.aspx", Import)
-        Assert.Equal("更新数据[2] 条，其中成功入库[0] 条,没有入库[2] 条。", AlertOf(Client.Html))
+        Assert.Equal("更新数据[2] 条，其中成功入库[0] 条,没有入库[2] 条。", Alert(Client.Html))
         Assert.Equal("2", Site.Sql("Select Count(*) From SkyScore Where SkyCID='K" & N & "B';"))
     End Sub
 
@@ -142,9 +138,9 @@ Public Class ExcelReportTests
         Dim Client As SiteClient = Site.LoginAdmin()
         Dim Depart As String = OpenScorePage(Client, N)
         Client.Post("/excel_score.aspx", "DrpTerm", "1", "DrpYx", Depart, "DrpClass", "C" & N & "A", "DrpCoruse", "0", "TxtExcel", "/Upload/Excel/x.xls", "BtnOk", "导入成绩")
-        Assert.Equal("请选择需要导入成绩的学期、院系、班级和课程信息！", AlertOf(Client.Html))
+        Assert.Equal("请选择需要导入成绩的学期、院系、班级和课程信息！", Alert(Client.Html))
         Client.Post("/excel_score.aspx", "DrpTerm", "1", "DrpYx", Depart, "DrpClass", "C" & N & "A", "DrpCoruse", "K" & N & "B", "TxtExcel", "/Upload/Excel/none" & N & ".xls", "BtnOk", "导入成绩")
-        Assert.Equal("数据导入失败，可能是数据格式不正确，请下载标准的Excel格式文件，并不能修改列标题！", AlertOf(Client.Html))
+        Assert.Equal("数据导入失败，可能是数据格式不正确，请下载标准的Excel格式文件，并不能修改列标题！", Alert(Client.Html))
         Assert.Equal("0", Site.Sql("Select Count(*) From SkyScore Where SkyCID='K" & N & "B';"))
     End Sub
 
@@ -167,10 +163,10 @@ Public Class ExcelReportTests
         Dim Import() As String = {"DrpYx", "D" & N, "DrpClass", "C" & N & "B", "TxtExcel", "/Upload/Excel/甲班" & N & "学生基本信息表.xls", "BtnOk", "导入学生"}
         '学号已有：不入库
         Client.Post("/excel_student.aspx", Import)
-        Assert.Equal("更新数据[2] 条，其中成功入库[0] 条,没有入库[2] 条。", AlertOf(Client.Html))
+        Assert.Equal("更新数据[2] 条，其中成功入库[0] 条,没有入库[2] 条。", Alert(Client.Html))
         Site.Sql("Delete From SkyStudent Where SkyClass='C" & N & "A';")
         Client.Post("/excel_student.aspx", Import)
-        Assert.Equal("更新数据[2] 条，其中成功入库[2] 条,没有入库[0] 条。", AlertOf(Client.Html))
+        Assert.Equal("更新数据[2] 条，其中成功入库[2] 条,没有入库[0] 条。", Alert(Client.Html))
         Assert.Equal("张一|p1|男|111|D" & N, Site.Sql("Select UserName, UserPwd, UserSex, UserTel, SkyDepart From SkyStudent Where UserID='S" & N & "1' And SkyClass='C" & N & "B';"))
         Assert.Equal("1", Site.Sql("Select Count(*) From SkyStudent Where UserID='S" & N & "2' And SkyClass='C" & N & "B';"))
     End Sub
@@ -183,7 +179,7 @@ Public Class ExcelReportTests
         Dim Client As SiteClient = Site.LoginAdmin()
         OpenStudentPage(Client, N)
         Client.Post("/excel_student.aspx", "DrpYx", "D" & N, "DrpClass", "C" & N & "B", "TxtExcel", FilePath, "BtnOk", "导入学生")
-        Assert.Equal("更新数据[2] 条，其中成功入库[1] 条,没有入库[1] 条。", AlertOf(Client.Html))
+        Assert.Equal("更新数据[2] 条，其中成功入库[1] 条,没有入库[1] 条。", Alert(Client.Html))
         Assert.Equal("王七|女|C" & N & "B|D" & N, Site.Sql("Select UserName, UserSex, SkyClass, SkyDepart From SkyStudent Where UserID='S" & N & "7';"))
         Assert.Equal("0", Site.Sql("Select Count(*) From SkyStudent Where UserName='无号';"))
     End Sub
@@ -196,9 +192,9 @@ Public Class ExcelReportTests
         Dim Client As SiteClient = Site.LoginAdmin()
         OpenStudentPage(Client, N)
         Client.Post("/excel_student.aspx", "DrpYx", "D" & N, "DrpClass", "0", "TxtExcel", FilePath, "BtnOk", "导入学生")
-        Assert.Equal("请选择需要导入数据的院系和班级信息！", AlertOf(Client.Html))
+        Assert.Equal("请选择需要导入数据的院系和班级信息！", Alert(Client.Html))
         Client.Post("/excel_student.aspx", "DrpYx", "D" & N, "DrpClass", "C" & N & "B", "TxtExcel", FilePath, "BtnOk", "导入学生")
-        Assert.Equal("数据导入失败，可能是数据格式不正确，请下载标准的Excel格式文件，并不能修改列标题！", AlertOf(Client.Html))
+        Assert.Equal("数据导入失败，可能是数据格式不正确，请下载标准的Excel格式文件，并不能修改列标题！", Alert(Client.Html))
         Assert.Equal("0", Site.Sql("Select Count(*) From SkyStudent Where UserID='S" & N & "8';"))
     End Sub
 

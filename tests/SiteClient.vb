@@ -106,3 +106,12 @@ Public Class SiteClient
     End Function
 
 End Class
+
+Public Module SitePage
+
+    '页面弹出的提示文字（window.alert）
+    Public Function Alert(ByVal Html As String) As String
+        Return Regex.Match(Html, "window\.alert\('lanvevan教务管理系统提示您:(.*?)'\);").Groups(1).Value
+    End Function
+
+End Module
