@@ -21,24 +21,6 @@ Public Class ExamBankTests
         Return (Threading.Interlocked.Increment(Counter) + 100).ToString & (DateTime.Now.Ticks Mod 1000000).ToString("000000")
     End Function
 
-    '经页面增加题库大类，返回其编号
-    Private Function NewTopSort(ByVal Admin As SiteClient, ByVal Name As String) As String
-        Admin.Get("/School_ExamSort.aspx")
-        Admin.Post("/School_ExamSort.aspx", "TxtTerm1", Name, "TxtShowID1", "1", "Btn1", "增加")
-        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
-        Return Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "';")
-    End Function
-
-    '经页面增加题库大类及其子分类，返回子分类编号
-    Private Function NewSubSort(ByVal Admin As SiteClient) As String
-        Dim Name As String = "类" & Unique()
-        Dim Parent As String = NewTopSort(Admin, Name)
-        Admin.Get("/ExamSortSmall.aspx")
-        Admin.Post("/ExamSortSmall.aspx", "Drp1", Parent, "TxtTerm1", Name & "子", "TxtShowID1", "1", "Btn1", "增加")
-        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
-        Return Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "子';")
-    End Function
-
     Private Function NewPoint(ByVal Admin As SiteClient, ByVal Name As String, Optional ByVal Parent As String = "0") As String
         Admin.Get("/ExamPoint.aspx")
         Admin.Post("/ExamPoint.aspx", "Drp1", Parent, "TxtTerm1", Name, "TxtShowID1", "1", "TxtF1", "5", "Btn1", "增加")
@@ -46,23 +28,13 @@ Public Class ExamBankTests
         Return Site.Sql("Select ID From SkyExamPoint Where PName='" & Name & "';")
     End Function
 
-    '经 ExamDataInfo 增加一道试题，返回其编号；More 为该类试题的答案字段
-    Private Function AddQuestion(ByVal Admin As SiteClient, ByVal Sort As String, ByVal Point As String, ByVal Kind As String, ByVal Name As String, ByVal ParamArray More() As String) As String
-        Admin.Get("/ExamDataInfo.aspx")
-        Dim Fields As New List(Of String)({"DrpType", Kind, "DrpExamSort", Sort, "DrpExamPoint", Point, "DrpExamGrade", "3", "DrpExamScore", "2", "TxtName", Name, "TxtImages", "", "BtnSave", "保存"})
-        Fields.AddRange(More)
-        Admin.Post("/ExamDataInfo.aspx", Fields.ToArray)
-        Assert.Equal("增加试题信息成功!", Alert(Admin.Html))
-        Return Site.Sql("Select ID From SkyExamData Where DName='" & Name & "';")
-    End Function
-
     '一个子分类，内有每类试题各 Count 道，返回子分类编号
     Private Function NewBank(ByVal Admin As SiteClient, ByVal Count As Integer) As String
-        Dim Sort As String = NewSubSort(Admin)
+        Dim Sort As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Point As String = NewPoint(Admin, "点" & Unique())
         For I As Integer = 1 To Count
             For Kind As Integer = 1 To 5
-                AddQuestion(Admin, Sort, Point, Kind.ToString, "题" & Unique(), "TxtValues", "A" & vbCrLf & "B", "AnswerRadio", "A", "AnswerChk$0", "A", "AnswerJudge", "1")
+                AddQuestion(Site, Admin, Sort, Point, Kind.ToString, "题" & Unique(), "2", "TxtValues", "A" & vbCrLf & "B", "AnswerRadio", "A", "AnswerChk$0", "A", "AnswerJudge", "1")
             Next
         Next
         Return Sort
@@ -120,7 +92,7 @@ Public Class ExamBankTests
     Public Sub TopSortIsAddedRenamedFromTheGridAndDeleted()
         Dim Admin As SiteClient = Site.LoginAdmin()
         Dim Name As String = "大类" & Unique()
-        Dim ID As String = NewTopSort(Admin, Name)
+        Dim ID As String = NewTopSort(Site, Admin, Name)
         Dim Html As String = Admin.Get("/School_ExamSort.aspx?currentpage=999")
         Dim Row As Match = Regex.Match(Html, "<td>" & ID & "</td><td><span title=""" & ID & """><input id=""[^""]+"" type=""checkbox"" name=""([^""]+)\$ChkSelect"" />")
         Assert.True(Row.Success)
@@ -139,14 +111,14 @@ Public Class ExamBankTests
     <Fact>
     Public Sub SubSortIsListedUnderItsParentMovedAndDeleted()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sub1 As String = NewSubSort(Admin)
+        Dim Sub1 As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Parent As String = Site.Sql("Select ParentID From SkyExamSort Where ID=" & Sub1 & ";")
         Dim ParentName As String = Site.Sql("Select SName From SkyExamSort Where ID=" & Parent & ";")
         Assert.Contains("window.location='ExamSortSmall.aspx?ID=" & Parent & "'", Admin.Html)
         Dim Html As String = Admin.Get("/ExamSortSmall.aspx?ID=" & Parent)
         Assert.Contains("〖" & ParentName & "〗", Html)
         Assert.Matches("<td>" & Sub1 & "</td>.*<td>" & ParentName & "子</td><td>1</td><td>" & ParentName & "</td>", Html)
-        Dim Other As String = NewTopSort(Admin, "大类" & Unique())
+        Dim Other As String = NewTopSort(Site, Admin, "大类" & Unique())
         Admin.Get("/ExamSortSmall.aspx?ID=" & Parent)
         Admin.PostBack("DataArtList$ctl01$ctl00")
         Assert.Matches("<option selected=""selected"" value=""" & Parent & """>", Admin.Html)
@@ -164,7 +136,7 @@ Public Class ExamBankTests
     <Fact>
     Public Sub SortCacheServesBothTheParentListAndTheQuestionFormsTree()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sub1 As String = NewSubSort(Admin)
+        Dim Sub1 As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Parent As String = Site.Sql("Select ParentID From SkyExamSort Where ID=" & Sub1 & ";")
         Assert.Contains("<option value=""" & Sub1 & """>├", Admin.Get("/ExamDataInfo.aspx"))
         Dim Html As String = Admin.Get("/ExamSortSmall.aspx")
@@ -176,7 +148,7 @@ Public Class ExamBankTests
     <Fact>
     Public Sub SubSortWithoutAnOrderFailsAndDeleteWithoutAChoiceIsRefused()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Parent As String = NewTopSort(Admin, "大类" & Unique())
+        Dim Parent As String = NewTopSort(Site, Admin, "大类" & Unique())
         Admin.Get("/ExamSortSmall.aspx")
         Admin.Post("/ExamSortSmall.aspx", "Drp1", Parent, "TxtTerm1", "无顺序", "TxtShowID1", "", "Btn1", "增加")
         Assert.Equal("增加题库分类信息失败！", Alert(Admin.Html))
@@ -231,14 +203,14 @@ Public Class ExamBankTests
     <Fact>
     Public Sub EachKindOfQuestionIsStoredWithItsOptionsAndAnswer()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sort As String = NewSubSort(Admin)
+        Dim Sort As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Point As String = NewPoint(Admin, "点" & Unique())
         Dim Tag As String = Unique()
-        Dim Fill As String = AddQuestion(Admin, Sort, Point, "1", "填空" & Tag & "{_}和{_}", "TxtValues", "2" & vbCrLf & "4" & vbCrLf, "ChkIsChange", "on")
-        Dim One As String = AddQuestion(Admin, Sort, Point, "2", "单选" & Tag, "TxtValues", "6" & vbCrLf & "9" & vbCrLf & "12", "AnswerRadio", "B")
-        Dim Many As String = AddQuestion(Admin, Sort, Point, "3", "多选" & Tag, "TxtValues", "2" & vbCrLf & "3" & vbCrLf & "4", "AnswerChk$0", "A", "AnswerChk$2", "C")
-        Dim Judge As String = AddQuestion(Admin, Sort, Point, "4", "判断" & Tag, "AnswerJudge", "0")
-        Dim Essay As String = AddQuestion(Admin, Sort, Point, "5", "问答" & Tag, "TxtValues", "第一行" & vbCrLf & "第二行")
+        Dim Fill As String = AddQuestion(Site, Admin, Sort, Point, "1", "填空" & Tag & "{_}和{_}", "2", "TxtValues", "2" & vbCrLf & "4" & vbCrLf, "ChkIsChange", "on")
+        Dim One As String = AddQuestion(Site, Admin, Sort, Point, "2", "单选" & Tag, "2", "TxtValues", "6" & vbCrLf & "9" & vbCrLf & "12", "AnswerRadio", "B")
+        Dim Many As String = AddQuestion(Site, Admin, Sort, Point, "3", "多选" & Tag, "2", "TxtValues", "2" & vbCrLf & "3" & vbCrLf & "4", "AnswerChk$0", "A", "AnswerChk$2", "C")
+        Dim Judge As String = AddQuestion(Site, Admin, Sort, Point, "4", "判断" & Tag, "2", "AnswerJudge", "0")
+        Dim Essay As String = AddQuestion(Site, Admin, Sort, Point, "5", "问答" & Tag, "2", "TxtValues", "第一行" & vbCrLf & "第二行")
         Assert.Contains("window.location='ExamData.aspx'", Admin.Html)
         Dim Q As String = "Select IID, SID, DPID, DScore, DGrade, DContext, DAnswer, UserID From SkyExamData Where ID="
         Assert.Equal("1|" & Sort & "|" & Point & "|2|3|1|2~4|admin", Site.Sql(Q & Fill & ";"))
@@ -251,10 +223,10 @@ Public Class ExamBankTests
     <Fact>
     Public Sub QuestionIsReopenedFromTheListForEditingAndUpdated()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sort As String = NewSubSort(Admin)
+        Dim Sort As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Point As String = NewPoint(Admin, "点" & Unique())
         Dim Name As String = "多选" & Unique()
-        Dim ID As String = AddQuestion(Admin, Sort, Point, "3", Name, "TxtValues", "甲" & vbCrLf & "乙" & vbCrLf & "丙", "AnswerChk$1", "B")
+        Dim ID As String = AddQuestion(Site, Admin, Sort, Point, "3", Name, "2", "TxtValues", "甲" & vbCrLf & "乙" & vbCrLf & "丙", "AnswerChk$1", "B")
         Dim List As String = Admin.Get("/ExamData.aspx")
         Assert.Contains("<td>" & ID & "</td><td>" & Name & "</td><td><a href=""ExamDataInfo.aspx?ID=" & ID & """>修改</a></td><td><a href=""ExamDataInfoShow.aspx?ID=" & ID & """", List)
         Dim Html As String = Admin.Get("/ExamDataInfo.aspx?ID=" & ID)
@@ -279,10 +251,10 @@ Public Class ExamBankTests
     <Fact>
     Public Sub PreviewShowsTheQuestionInTheTemplateWithTheAnswerMarked()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sort As String = NewSubSort(Admin)
+        Dim Sort As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Point As String = NewPoint(Admin, "点" & Unique())
         Dim Name As String = "单选" & Unique()
-        Dim ID As String = AddQuestion(Admin, Sort, Point, "2", Name, "TxtValues", "六" & vbCrLf & "九", "AnswerRadio", "B")
+        Dim ID As String = AddQuestion(Site, Admin, Sort, Point, "2", Name, "2", "TxtValues", "六" & vbCrLf & "九", "AnswerRadio", "B")
         Dim Html As String = New SiteClient(Site.BaseUrl).Get("/ExamDataInfoShow.aspx?ID=" & ID)
         Assert.Contains("第" & ID & "题 〖单选题〗 " & Name, Html)
         Assert.Contains("A、六<br>", Html)
@@ -294,11 +266,11 @@ Public Class ExamBankTests
     <Fact>
     Public Sub PopupListsQuestionsOfOneSortAndKindAndMarksTheChosenOnes()
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sort As String = NewSubSort(Admin)
+        Dim Sort As String = NewSubSort(Site, Admin, "类" & Unique())
         Dim Point As String = NewPoint(Admin, "点" & Unique())
-        Dim First As String = AddQuestion(Admin, Sort, Point, "4", "判断" & Unique(), "AnswerJudge", "1")
-        Dim Second As String = AddQuestion(Admin, Sort, Point, "4", "判断" & Unique(), "AnswerJudge", "0")
-        AddQuestion(Admin, Sort, Point, "2", "单选" & Unique(), "TxtValues", "甲" & vbCrLf & "乙", "AnswerRadio", "A")
+        Dim First As String = AddQuestion(Site, Admin, Sort, Point, "4", "判断" & Unique(), "2", "AnswerJudge", "1")
+        Dim Second As String = AddQuestion(Site, Admin, Sort, Point, "4", "判断" & Unique(), "2", "AnswerJudge", "0")
+        AddQuestion(Site, Admin, Sort, Point, "2", "单选" & Unique(), "2", "TxtValues", "甲" & vbCrLf & "乙", "AnswerRadio", "A")
         Dim SortName As String = Site.Sql("Select SName From SkyExamSort Where ID=" & Sort & ";")
         'D holds the chosen IDs; one that only contains another's digits does not mark it
         Dim Html As String = Admin.Get("/ExamDataInfoSelect.aspx?A=" & Sort & "&B=2&C=4&D=" & Second & "," & First & "9")

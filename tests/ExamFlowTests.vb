@@ -14,41 +14,19 @@ Public Class ExamFlowTests
         Site = Fixture
     End Sub
 
-    '题库大类及其子分类（School_ExamSort、ExamSortSmall），返回子分类编号
-    Private Function NewSubSort(ByVal Admin As SiteClient, ByVal Name As String) As String
-        Admin.Get("/School_ExamSort.aspx")
-        Admin.Post("/School_ExamSort.aspx", "TxtTerm1", Name, "TxtShowID1", "1", "Btn1", "增加")
-        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
-        Dim Parent As String = Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "';")
-        Admin.Get("/ExamSortSmall.aspx")
-        Admin.Post("/ExamSortSmall.aspx", "Drp1", Parent, "TxtTerm1", Name & "子", "TxtShowID1", "1", "Btn1", "增加")
-        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
-        Return Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "子';")
-    End Function
-
-    '一道试题（ExamDataInfo），返回编号；More 为该类试题的答案字段
-    Private Function AddQuestion(ByVal Admin As SiteClient, ByVal Sort As String, ByVal Point As String, ByVal Kind As String, ByVal Name As String, ByVal ParamArray More() As String) As String
-        Admin.Get("/ExamDataInfo.aspx")
-        Dim Fields As New List(Of String)({"DrpType", Kind, "DrpExamSort", Sort, "DrpExamPoint", Point, "DrpExamGrade", "3", "DrpExamScore", "5", "TxtName", Name, "TxtImages", "", "BtnSave", "保存"})
-        Fields.AddRange(More)
-        Admin.Post("/ExamDataInfo.aspx", Fields.ToArray)
-        Assert.Equal("增加试题信息成功!", Alert(Admin.Html))
-        Return Site.Sql("Select ID From SkyExamData Where DName='" & Name & "';")
-    End Function
-
     <Fact>
     Public Sub StudentTakesATeachersPaperFromTheBankAndTheResultIsListed()
         Dim U As String = ExamSite.Unique()
         '管理员：题库分类、知识点、三道试题
         Dim Admin As SiteClient = Site.LoginAdmin()
-        Dim Sort As String = NewSubSort(Admin, "流程库" & U)
+        Dim Sort As String = NewSubSort(Site, Admin, "流程库" & U)
         Admin.Get("/ExamPoint.aspx")
         Admin.Post("/ExamPoint.aspx", "Drp1", "0", "TxtTerm1", "流程点" & U, "TxtShowID1", "1", "TxtF1", "5", "Btn1", "增加")
         Assert.Equal("增加知识点信息成功!", Alert(Admin.Html))
         Dim Point As String = Site.Sql("Select ID From SkyExamPoint Where PName='流程点" & U & "';")
-        Dim Fill As String = AddQuestion(Admin, Sort, Point, "1", "首都{_}与最大城市{_}" & U, "TxtValues", "北京" & vbCrLf & "上海")
-        Dim One As String = AddQuestion(Admin, Sort, Point, "2", "栈的特点" & U, "TxtValues", "先进先出" & vbCrLf & "后进先出", "AnswerRadio", "B")
-        Dim Judge As String = AddQuestion(Admin, Sort, Point, "4", "链表可随机存取" & U, "AnswerJudge", "0")
+        Dim Fill As String = AddQuestion(Site, Admin, Sort, Point, "1", "首都{_}与最大城市{_}" & U, "5", "TxtValues", "北京" & vbCrLf & "上海")
+        Dim One As String = AddQuestion(Site, Admin, Sort, Point, "2", "栈的特点" & U, "5", "TxtValues", "先进先出" & vbCrLf & "后进先出", "AnswerRadio", "B")
+        Dim Judge As String = AddQuestion(Site, Admin, Sort, Point, "4", "链表可随机存取" & U, "5", "AnswerJudge", "0")
 
         '班级、课程、任课教师、学生（其他页面的数据）；院系取出卷页面院系列表中的第一个
         Site.Sql("Insert Into SkyDepartMent (SkyDepart, SkyDID, ShowID) Select '测试院系', '5900', 99 Where Not Exists (Select 1 From SkyDepartMent);")

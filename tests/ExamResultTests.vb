@@ -367,6 +367,33 @@ Public Module ExamSite
         Return (Threading.Interlocked.Increment(Counter) + 500).ToString & (DateTime.Now.Ticks Mod 1000000).ToString("000000")
     End Function
 
+    '经页面增加题库大类，返回其编号
+    Public Function NewTopSort(ByVal Site As SiteFixture, ByVal Admin As SiteClient, ByVal Name As String) As String
+        Admin.Get("/School_ExamSort.aspx")
+        Admin.Post("/School_ExamSort.aspx", "TxtTerm1", Name, "TxtShowID1", "1", "Btn1", "增加")
+        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
+        Return Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "';")
+    End Function
+
+    '经页面增加题库大类 Name 及其子分类 Name & "子"，返回子分类编号
+    Public Function NewSubSort(ByVal Site As SiteFixture, ByVal Admin As SiteClient, ByVal Name As String) As String
+        Dim Parent As String = NewTopSort(Site, Admin, Name)
+        Admin.Get("/ExamSortSmall.aspx")
+        Admin.Post("/ExamSortSmall.aspx", "Drp1", Parent, "TxtTerm1", Name & "子", "TxtShowID1", "1", "Btn1", "增加")
+        Assert.Equal("增加题库分类信息成功!", Alert(Admin.Html))
+        Return Site.Sql("Select ID From SkyExamSort Where SName='" & Name & "子';")
+    End Function
+
+    '经 ExamDataInfo 增加一道试题，返回其编号；Score 为每题分数，More 为该类试题的答案字段
+    Public Function AddQuestion(ByVal Site As SiteFixture, ByVal Admin As SiteClient, ByVal Sort As String, ByVal Point As String, ByVal Kind As String, ByVal Name As String, ByVal Score As String, ByVal ParamArray More() As String) As String
+        Admin.Get("/ExamDataInfo.aspx")
+        Dim Fields As New List(Of String)({"DrpType", Kind, "DrpExamSort", Sort, "DrpExamPoint", Point, "DrpExamGrade", "3", "DrpExamScore", Score, "TxtName", Name, "TxtImages", "", "BtnSave", "保存"})
+        Fields.AddRange(More)
+        Admin.Post("/ExamDataInfo.aspx", Fields.ToArray)
+        Assert.Equal("增加试题信息成功!", Alert(Admin.Html))
+        Return Site.Sql("Select ID From SkyExamData Where DName='" & Name & "';")
+    End Function
+
     '交卷：带上试卷页隐藏的试卷编号与开始时间（Answers 为 名称, 值 …，同名可多次）
     Public Function HandIn(ByVal Client As SiteClient, ByVal PaperID As String, ByVal ParamArray Answers() As String) As String
         Dim Start As String = Regex.Match(Client.Html, "name=""PapersStartTime""   value='([^']*)'").Groups(1).Value
