@@ -105,7 +105,7 @@ Public Class Admin_Class
             Btn2.Enabled = True
             ' Cell indexes assume the grid's column order: 0 is ID, 2 is class code, 3 is class
             ' name, and 6 is department ID. Reordering the columns breaks this.
-            Me.TxtTerm2.Text = e.Item.Cells(3).Text.ToString.Trim
+            Me.TxtTerm2.Text = SkyToolCellText(e.Item.Cells(3)).Trim
             Srt3 = e.Item.Cells(6).Text.ToString.Trim
             DrpDepart2.ClearSelection()
             For Str2 = 0 To DrpDepart2.Items.Count - 1
@@ -116,7 +116,7 @@ Public Class Admin_Class
                     Exit For
                 End If
             Next
-            Me.TxtDID2.Text = e.Item.Cells(2).Text.ToString.Trim
+            Me.TxtDID2.Text = SkyToolCellText(e.Item.Cells(2)).Trim
             ' The ToolTip keeps the row ID across the postback. Btn2_Click reads it back as the
             ' WHERE key.
             Me.TxtTerm2.ToolTip = Str1
@@ -309,9 +309,10 @@ Public Class Admin_Class
         ' An ID search needs a numeric keyword. Otherwise it returns without changing the current
         ' listing, as an empty keyword does.
         If Str1 = "ID" Then
-            If Not IsNumeric(Str2) Then Exit Sub
-            SQL = "Select * From " & TName & " Where iD=" & Str2.Trim & " Order by ID Desc"
-            SQL1 = "Select Count(*) From " & TName & " Where iD=" & Str2.Trim & ""
+            Dim RowID As Long
+            If Not Long.TryParse(Str2, RowID) Then Exit Sub
+            SQL = "Select * From " & TName & " Where iD=" & RowID.ToString & " Order by ID Desc"
+            SQL1 = "Select Count(*) From " & TName & " Where iD=" & RowID.ToString & ""
         Else
             ' The column name comes from DrpType's value, with "]" doubled so that it stays inside
             ' the brackets.
