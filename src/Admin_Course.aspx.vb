@@ -314,7 +314,7 @@ Public Class Admin_Course
                 Next
             End If
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("读取班级信息失败！")
         End Try
 
     End Function
