@@ -413,8 +413,8 @@ Public Class Admin_CourseInfo
 
                                 txt = SkyCourseNewInfo(sCodeClass(1))
 
-                                TeacherCourse = "<Font Color='#FF0000' title='课程名称:" & sCodeClass(2) & "|课程编号:" & sCodeClass(1) & "|开课教师:" & sCodeClass(3) & txt & "'>"
-                                TeacherCourse = TeacherCourse & SkyToolgetTopic(sCodeClass(2), 8) & "</Font>"
+                                TeacherCourse = "<Font Color='#FF0000' title='课程名称:" & HtmlText(sCodeClass(2)) & "|课程编号:" & HtmlText(sCodeClass(1)) & "|开课教师:" & HtmlText(sCodeClass(3)) & HtmlText(txt) & "'>"
+                                TeacherCourse = TeacherCourse & HtmlText(SkyToolgetTopic(sCodeClass(2), 8)) & "</Font>"
 
                                 ItemNum = ChkMain.Items(j).Text.ToString.Length
                                 If ItemNum = 3 Then
@@ -489,7 +489,7 @@ Public Class Admin_CourseInfo
         For i = 0 To ChkMain.Items.Count - 1
             UCcode = ChkMain.Items(i).Value.ToString.Trim
             UCcode = ChkMain.Items(i).Value
-            If UCcode <> "0" Then
+            If UCcode.IndexOf(SkyCourseD.ToString) < 0 Then
                 SkyCodelistCount += 1
                 New_CourseSkyCode(SkyCodelistCount) = ChkMain.Items(i).Value.Trim
             End If
@@ -564,6 +564,11 @@ Public Class Admin_CourseInfo
     Private Function SqlSafeText(ByVal Value As String) As String
         If Value Is Nothing Then Return ""
         Return Value.Replace("'", "''")
+    End Function
+
+    Private Function HtmlText(ByVal Value As String) As String
+        If Value Is Nothing Then Return ""
+        Return HttpUtility.HtmlEncode(Value).Replace("'", "&#39;")
     End Function
     '/// <summary>
     '/// 开课
