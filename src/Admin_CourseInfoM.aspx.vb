@@ -305,6 +305,7 @@ Public Class Admin_CourseInfoM
     Private Sub DrpSearch_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DrpSearch.SelectedIndexChanged
         Dim Did As String = DrpSearch.Items(DrpSearch.SelectedIndex).Value.Trim
         Call InitClass(Did)
+        Call Me.InitCourseTable()
     End Sub
     '加载班级名称
     Private Function InitClass(ByVal DID As String)
@@ -583,12 +584,12 @@ Public Class Admin_CourseInfoM
         If tid = 0 Then Exit Sub
         Dim i As Integer
         Dim J As Integer
-        ' Every grid value is a non-"0" slot code, so TitemNum ends as the full grid size,
-        ' occupied slots included.
+        ' Occupied slots carry appended course text after SkyCourseD, so TitemNum counts only
+        ' the free slots.
         For I = 0 To ChkMain.Items.Count - 1
             tempStr = ChkMain.Items(I).Value.ToString.Trim
             tempStr = ChkMain.Items(I).Value
-            If tempStr <> "0" Then
+            If tempStr <> "0" And tempStr.IndexOf(SkyCourseD.ToString) < 0 Then
                 TitemNum += 1
                 ItemsStr(TitemNum) = ChkMain.Items(I).Value.Trim
             End If
@@ -766,6 +767,10 @@ Public Class Admin_CourseInfoM
         Dim ID, TableName As String
         Dim strSql As String
 
+        If Not TxtAddNum.ReadOnly Then
+            LiteralScript.Text = SkyToolAlertMessage("修改失败!\n您可能有的数据没有填写或数据不干净!")
+            Exit Sub
+        End If
         UpStr(1) = TxtAddNum.Text.ToString
         ' The ToolTip holds the course row ID set in InitCourseInfo and is the key of the Update
         ' below. DropTeacher_SelectedIndexChanged also writes into it, but the teacher list is
