@@ -84,7 +84,7 @@ Partial Public Class ExamScoreSort
             e.Item.Cells(2).Attributes.Add("title", "试卷编号:" & Str)
             Str = e.Item.Cells(3).Text.ToString
             e.Item.Cells(3).Text = SkyExamType(Str)
-            e.Item.Cells(3).Attributes.Add("title", "试卷编号:" & Str)
+            e.Item.Cells(3).Attributes.Add("title", "考试类型:" & Str)
             Str = e.Item.Cells(4).Text.ToString
             e.Item.Cells(4).Text = SkyGetUserName(Str)
             e.Item.Cells(4).Attributes.Add("title", "学生学号:" & Str)
