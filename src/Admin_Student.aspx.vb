@@ -247,7 +247,7 @@ Public Class Admin_Student
             Next i
 
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 
