@@ -286,7 +286,7 @@ Public Class Admin_StudentInfo
                 DrpBj.Items.Add(l3)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级列表失败")
         End Try
     End Function
 
