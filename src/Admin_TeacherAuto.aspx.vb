@@ -98,7 +98,7 @@ Partial Public Class Admin_TeacherAuto
         Dim SuccNum, ErrNum As Integer
         Dim I, J As Single
         SuccNum = 0 : ErrNum = 0
-        Dim SkyLIDUser(1000), SkyLInfo(1000) As String
+        Dim SkyLIDUser(Math.Max(1000, CInt(SkyUserAdd(5)))), SkyLInfo(Math.Max(1000, CInt(SkyUserAdd(5)))) As String
         For J = CInt(SkyUserAdd(4)) To CInt(SkyUserAdd(5))
             InNum = SkyUserAdd(3) & NumTostr(J)
             SQL = "Insert Into " + TName + "(SkyDepart,SkyClass,UserID,UserPwd,UserName,UserInd"
@@ -118,7 +118,7 @@ Partial Public Class Admin_TeacherAuto
         Next
         Application("SkyTeacher") = Nothing
 
-        Dim SkyMess As String = "系统提示 增加" & SkyUserAdd(5) & "个教师信息!\n成功数量:" & SuccNum.ToString & _
+        Dim SkyMess As String = "系统提示 增加" & (SuccNum + ErrNum).ToString & "个教师信息!\n成功数量:" & SuccNum.ToString & _
                     "人 失败数量:" & ErrNum.ToString & "人\n学号分别是:\n" & MessAll & ""
         SkyLog = "批量增加教师"
         SkyLogInfo(SkyLog, SkyMess)
