@@ -84,6 +84,9 @@ Public Class Admin_TopEdit
             TextBox5.Text = MyArr(5)
             DS.Dispose()
         Catch ex As Exception
+            BtnModify.Enabled = False
+            SkyLog = "系统读取信息错误！"
+            LiteralScript.Text = SkyToolAlertMessage(SkyLog)
         End Try
     End Sub
     Private Sub BtnModify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnModify.Click
