@@ -45,7 +45,7 @@ Public Class Admin_DataBase
         tmpPath = Server.MapPath(DBspath)
         If System.IO.File.Exists(tmpPath) Then
             Dim fi As New System.IO.FileInfo(tmpPath)
-            LiteralBF.Text = "文件备份时间：" & fi.LastAccessTime.ToString & " <a href='" & DBspath & "' target='target'>〖下载〗</a>"
+            LiteralBF.Text = "文件备份时间：" & fi.LastWriteTime.ToString & " <a href='" & DBspath & "' target='target'>〖下载〗</a>"
         End If
     End Sub
 
@@ -56,8 +56,8 @@ Public Class Admin_DataBase
 
     ''' <marks>创建数据集。</marks>
     Function CreateDataSet1(ByVal strSQL As String, ByVal TableName As String) As DataSet
+        Dim Conn As New System.Data.OleDb.OleDbConnection()
         Try
-            Dim Conn As New System.Data.OleDb.OleDbConnection()
             Dim Cmd As New System.Data.OleDb.OleDbCommand()
             Conn.ConnectionString = SkyGetConnStr()
             Conn.Open() 'Open the connection
@@ -73,6 +73,8 @@ Public Class Admin_DataBase
             Conn.Dispose()
         Catch ex As Exception
             LiteralScript.Text = SkyToolAlertMessage(ex.ToString.Replace(Chr(13), "").Replace(Chr(9), "").Replace(Chr(10), ""))
+        Finally
+            Conn.Dispose()
         End Try
     End Function
     Private Sub BtnSql_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSql.Click
@@ -98,6 +100,7 @@ Public Class Admin_DataBase
         tmpPathSrc = Server.MapPath(ConfigurationSettings.AppSettings("XcDataSrc"))
         If System.IO.File.Exists(tmpPathSrc) Then
             System.IO.File.Copy(tmpPathSrc, tmpPathGo, True)
+            System.IO.File.SetLastWriteTime(tmpPathGo, Now)
             showDat()
             LiteralScript.Text = SkyToolAlertMessage("备份数据成功！")
         End If
@@ -118,10 +121,12 @@ Public Class Admin_DataBase
         SQLs(6) = "Delete From SkyDepartMent"
         SQLs(7) = "Delete From SkyCourse"
         SQLs(8) = "Delete From SkyClass"
+        Dim failed As Boolean = False
         For I = 1 To 8
             result = SkyDataSQLOpr(SQLs(I))
+            If result <> 0 Then failed = True
         Next
-        If result = 0 Then
+        If Not failed Then
             LiteralScript.Text = SkyToolAlertMessage("系统提示您:数据初试化成功，您需要重新输入数据！")
         Else
             LiteralScript.Text = SkyToolAlertMessage("系统提示您:数据初试化失败！")
