@@ -80,7 +80,7 @@ Public Class Admin_Design
                 SkyTmp = SkyToolDBNull(SkyDs.Tables(SkyTable).Rows(0).Item("SHave"))
                 SkyTmpArray = SkyTmp.Split("|")
                 For SkyI = 0 To ChkSelect.Items.Count - 1
-                    If SkyTmpArray(SkyI) = "0" Then
+                    If SkyI >= SkyTmpArray.Length OrElse SkyTmpArray(SkyI) = "0" Then
                         ChkSelect.Items(SkyI).Selected = False
                     Else
                         ChkSelect.Items(SkyI).Selected = True
