@@ -40,6 +40,9 @@ Public Class DisplayEmail
         Dim ds As New DataSet
         ds = SkyDataCreateDs(SqlStr, tablename)
         If ds.Tables(tablename).Rows.Count <> 0 Then
+            If sUserID <> Convert.ToString(ds.Tables(tablename).Rows(0)("skyFrom")) AndAlso sUserID <> Convert.ToString(ds.Tables(tablename).Rows(0)("SkyTo")) Then
+                Exit Sub
+            End If
             Literal1.Text = ds.Tables(tablename).Rows(0)("skyName")
             Literal2.Text = ds.Tables(tablename).Rows(0)("skyTime")
             Literal3.Text = ds.Tables(tablename).Rows(0)("skyFrom")
