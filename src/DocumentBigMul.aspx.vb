@@ -115,7 +115,7 @@ Public Class DocumentBigMul
             Upfsize = MyUploadFile.FileSize / 1024 '获得上传文件大小
             Dim chks As String
             chks = "|rar|zip|doc|xls|chm|hlp|cur|swf|rm|mp3|wav|mid|midi|ra|avi|mpg|mpeg|asf|asx|wma|mov|ram|gif|jpg|jpeg|bmp|cert"
-            If chks.IndexOf(AE(1).ToLower) < 0 Then
+            If (chks & "|").IndexOf("|" & AE(1).ToLower & "|") < 0 Then
 
                 Restr = "不支持的文件格式\n系统只支持：" & chks.ToLower
             Else
