@@ -126,7 +126,7 @@ Public Class DocumentListT
                 'ThisFileType是限定的文件类型，我们只处理该类型文件
                 'ThisFileType==""约定为处理全部文件，ThisFileType为处理文件的后缀！
                 '如果符合要求就设置为真，真开查询表设定
-                If InStrRev(ThisFileType.ToLower, FExtension.ToLower) >= 1 Then
+                If Array.IndexOf(ThisFileType.ToLower.Split("|"c), FExtension.ToLower) >= 0 Then
                     Filter_ext = True
                 Else
                     Filter_ext = False
@@ -146,13 +146,13 @@ Public Class DocumentListT
                 Dim tmppath As String
                 tmppath = "/" & fInfo.FullName.ToLower.Replace("\", "/").Replace(Session("MeOpenWlPath"), "") '以/开头的虚路径
 
-                newProtein("FName") = "<a title='查看详细' target='_blank' href='" & tmppath & "'>" & fInfo.Name.ToString() & "</a>"
+                newProtein("FName") = "<a title='查看详细' target='_blank' href='" & Server.HtmlEncode(tmppath) & "'>" & Server.HtmlEncode(fInfo.Name.ToString()) & "</a>"
                 newProtein("Fsrc") = FFNameToIMG(tmppath)
 
-                Dim FSize As Integer
-                FSize = CInt(fInfo.Length) '大小，对应大小为
+                Dim FSize As Long
+                FSize = CLng(fInfo.Length) '大小，对应大小为
                 i = i + 1 '文件数
-                rowsPerPage = rowsPerPage + FSize \ 1024
+                rowsPerPage = rowsPerPage + CInt(FSize \ 1024)
                 If FSize > 1024 Then
                     newProtein("Fsize") = (FSize \ 1024).ToString + " KB"
                 Else
@@ -219,7 +219,7 @@ Public Class DocumentListT
 
         '图形限定的后缀
         FilterImg = "css|doc|exe|gif|htm|html|inc|jpg|js|mdb|pdf|shtml|swf|txt|xls|zip"
-        If InStrRev(FilterImg.ToLower, ext.ToLower) >= 1 Then '表示找到
+        If Array.IndexOf(FilterImg.Split("|"c), ext) >= 0 Then '表示找到
         Else
             ext = "unknown"
         End If
@@ -240,7 +240,7 @@ Public Class DocumentListT
         End If
         Select Case PathX(UBound(PathX)).ToLower
             Case "gif", "jpg", "jpeg", "bmp", "png"
-                ImgSrc = "<img  onload='imgresize(this);' src=" & Fsrc & " border=0" & " title='鼠标单击应用 " & Fsrc & "' onClick=jsuserd('" & Fsrc & "');>"
+                ImgSrc = "<img  onload='imgresize(this);' src=""" & Server.HtmlEncode(Fsrc) & """ border=0" & " title=""鼠标单击应用 " & Server.HtmlEncode(Fsrc) & """ onClick=""jsuserd('" & JsAttr(Fsrc) & "');"">"
             Case "swf"
                 ImgSrc = GoIMGJudge("swf", Fsrc)
             Case "rar"
@@ -259,8 +259,11 @@ Public Class DocumentListT
         Return ImgSrc
 
     End Function
+    Private Function JsAttr(ByVal s As String) As String '将字符串转为可放入双引号属性内脚本字符串的形式
+        Return Server.HtmlEncode(HttpUtility.JavaScriptStringEncode(s))
+    End Function
     Private Function GoIMGJudge(ByVal t As String, ByVal Fsrc As String) As String '替换，返回替换后的内容，用于FFNameToIMG的一个子程序
-        Return "<img  src='/upload/filetype/" & t & ".gif' border=0" & " title='鼠标单击应用 " & Fsrc & "' onClick=jsuserd('" & Fsrc & "');>"
+        Return "<img  src='/upload/filetype/" & t & ".gif' border=0" & " title=""鼠标单击应用 " & Server.HtmlEncode(Fsrc) & """ onClick=""jsuserd('" & JsAttr(Fsrc) & "');"">"
     End Function
 
     Private Sub BtnCreate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnCreate.Click
