@@ -49,9 +49,10 @@ Public Class DocumentReName
             Dim Name_p As String
             ' The extension keeps its dot. For "/doc/a/report.pdf" this gives ".pdf", then the
             ' name "report", then the folder "/doc/a/" with its trailing slash. A name with no dot
-            ' makes LastIndexOf return -1, and Substring then throws.
+            ' gives an empty extension.
             strCodePos = fileall.LastIndexOf(".")
             strLength = fileall.Length
+            If strCodePos < 0 Then strCodePos = strLength
             '//芝保扩张名
             ex = fileall.Substring(strCodePos, strLength - strCodePos)
             Literal1.Text = ex
@@ -95,7 +96,7 @@ Public Class DocumentReName
             NewName_p = Server.MapPath(d_url & NewName_p)
             ex = Server.MapPath(d_url & ex)
             ' File.Move throws when the target exists, so this check shows a message instead.
-            If System.IO.File.Exists(NewName_p) Then
+            If System.IO.File.Exists(NewName_p) AndAlso String.Compare(NewName_p, ex, True) <> 0 Then
                 Response.Write("已经存在这个文件了")
                 Exit Sub
             End If
