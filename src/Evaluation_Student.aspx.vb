@@ -75,7 +75,7 @@ Public Class Evaluation_Student
             Dim sTitle As String
             Dim HypLink1 As HyperLink
 
-            sTitle = e.Item.Cells(3).Text.ToString
+            sTitle = HttpUtility.JavaScriptStringEncode(e.Item.Cells(3).Text.ToString)
 
             sIsDel = "您确实要进入〖" & sTitle & "〗信息的修改界面吗？"
 
