@@ -80,7 +80,7 @@ Public Class EvaluationGroup
             Dim Str As String
             Dim MyCell As TableCell
             Dim NewsTitle As String = e.Item.Cells(3).Text.ToString()
-            Str = "您确实要进入〖" & NewsTitle & "〗信息的修改界面吗？"
+            Str = "您确实要进入〖" & HttpUtility.JavaScriptStringEncode(NewsTitle) & "〗信息的修改界面吗？"
             ' Column indexes are tied to the grid layout. Cell 3 holds the title, and the first
             ' control of cell 7 must be a HyperLink or the cast fails.
             MyCell = e.Item.Cells(7)
