@@ -87,7 +87,7 @@ Public Class Evaluation_Teacher
             Dim Str As String
             Dim MyCell As TableCell
             Dim NewsTitle As String = e.Item.Cells(3).Text.ToString()
-            Str = "您确实要进入〖" & NewsTitle & "〗信息的修改界面吗？"
+            Str = "您确实要进入〖" & HttpUtility.JavaScriptStringEncode(NewsTitle) & "〗信息的修改界面吗？"
             ' In this grid the edit link is the first control of cell 9, not cell 7.
             MyCell = e.Item.Cells(9)
             Dim MyDel As HyperLink = MyCell.Controls(0)
