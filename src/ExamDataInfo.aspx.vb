@@ -41,8 +41,8 @@ Public Class ExamDataInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置初始化页的用户代码
         If Not Page.IsPostBack Then SkySQLErrorInit()
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
             SkyJudgeSoftUserOK()
             InitDrpInfo()
             InitInfo()
@@ -225,7 +225,7 @@ Public Class ExamDataInfo
             LiteralInfo.Text = CStr(SkyToolAlertShowMess(Key & "成功!", "ExamData.aspx"))
         Else
             LiteralInfo.Text = SkyToolAlertMessage("操作信息失败")
-            Response.Write(Temp)
+            Response.Write(Server.HtmlEncode(Temp))
         End If
     End Sub
 End Class
