@@ -112,12 +112,12 @@ Public Class ExamSaveFormInfo
                 DInfo = DInfo + SkyJG
                 DInfo = DInfo + "<br><b>" + (LoopNum + 1).ToString + "、" + SkyExamItemName(LoopNum + 1) + " </b>: 共" + DType.ToString + "题" + SkyExamDDesign
                 '第x题  共x道 -> 成绩
+                TrueTInfo = "" : FalseTInfo = "" : TempBSql = ""
                 If DType <> 0 Then
                     TSysInfo = TempArr1(LoopNum)
                     Dim TSysInfoArr() As String = TSysInfo.Split("*")
                     SQL = SkyGetStrSplitForSql(TSysInfo)
                     dt = SkyDataCreateDT(SQL, DataTab)
-                    TrueTInfo = "" : FalseTInfo = "" : TempBSql = ""
                     Dim LoopNumD As Integer = 0
                     ' The rows are read by position and come back sorted by ID ascending. The loop
                     ' count comes from the "*"-separated entries.
