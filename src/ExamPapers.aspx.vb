@@ -109,7 +109,7 @@ Public Class ExamPapers
             Dim UserName As String
             Dim Confirm As String
             Dim th As System.Web.UI.WebControls.TableCell
-            UserName = e.Item.Cells(2).Text.ToString
+            UserName = HttpUtility.JavaScriptStringEncode(e.Item.Cells(2).Text.ToString)
             Confirm = "您确实要进入修改试卷〖" & UserName & "〗信息界面吗？"
             th = CType(e.Item.Cells(10), TableCell)
             lb = CType(th.Controls(0), HyperLink)
@@ -287,7 +287,7 @@ Public Class ExamPapers
                 Me.DrpBj.Items.Add(objItemNoLimit)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 
@@ -320,7 +320,7 @@ Public Class ExamPapers
                 Me.DrpSkyCourse.Items.Add(objItemNoLimit)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载课程信息失败！")
         End Try
     End Function
 
