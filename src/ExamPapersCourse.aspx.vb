@@ -116,7 +116,7 @@ Partial Public Class ExamPapersCourse
 
             Dim categ As String
             Dim id As String
-            categ = e.Item.Cells(3).Text.ToString
+            categ = HttpUtility.JavaScriptStringEncode(e.Item.Cells(3).Text.ToString)
             id = "您确实要进入课程〖" & categ & "〗关联的试卷信息界面吗？"
             cell = e.Item.Cells(9)
             Dim c As System.Web.UI.WebControls.HyperLink = CType(cell.Controls(0), System.Web.UI.WebControls.HyperLink)
@@ -308,7 +308,7 @@ Partial Public Class ExamPapersCourse
                 Me.DrpBj.Items.Add(itemSelect)
             Next
         Catch exp As Exception
-            Response.Write(exp.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 End Class
