@@ -216,7 +216,8 @@ Partial Public Class ExamPapersInfo
             TxtC = CType(Me.FindControl("TxtInfoNum" & Count.ToString), TextBox)
             SValues2(Count) = TxtC.Text.ToString
             TxtNum = CType(Me.FindControl("TxtContextNum" & Count.ToString), TextBox)
-            SNum = TxtNum.Text.ToString
+            SNum = TxtNum.Text.ToString.Trim
+            If SNum = "" Then SNum = "0"
             If SValues2(Count) = "" Or SValues2(Count) = " " Then
                 If CInt(SNum) = 0 Then
                     '什么都不做
@@ -246,7 +247,11 @@ Partial Public Class ExamPapersInfo
             SValuesPlc = ""
             For Count = 1 To 5
                 TxtNum = CType(Me.FindControl("TxtContextNum" & Count.ToString), TextBox)
-                IVal1 = CInt(TxtNum.Text.ToString)
+                If TxtNum.Text.Trim = "" Then
+                    IVal1 = 0
+                Else
+                    IVal1 = CInt(TxtNum.Text.ToString)
+                End If
                 TxtC = CType(Me.FindControl("TxtCorse" & Count.ToString), TextBox)
                 SValues2(Count) = TxtC.Text.ToString
                 SValueScore += CInt(SValues2(Count)) * IVal1
