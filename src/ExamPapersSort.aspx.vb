@@ -103,7 +103,7 @@ Public Class ExamPapersSort
             e.Item.Cells(5).Attributes.Add("title", "试题类型:" & GetSkySubjectClass)
         End If
         If (e.Item.ItemType = ListItemType.Item) Or (e.Item.ItemType = ListItemType.EditItem) Or (e.Item.ItemType = ListItemType.AlternatingItem) Then
-            Dim SkySubject As String = CType(e.Item.Cells(2).Text, String)
+            Dim SkySubject As String = HttpUtility.JavaScriptStringEncode(CType(e.Item.Cells(2).Text, String))
             Dim ClientMess As String = "您确实要进入修改试卷〖" & SkySubject & "〗信息界面吗？"
             Dim LBTN As HyperLink
             LBTN = e.Item.Cells(10).Controls(0)
