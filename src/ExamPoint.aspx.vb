@@ -150,8 +150,11 @@ Public Class ExamPoint
             Dim TableName As String
             TableName = "SkyExamPoint"
             SQLString = "Delete From " & TableName & " Where ID=" & Str(Val(SelectType))
-            SkyDataSQLOpr(SQLString)
-            SkyLog = "删除知识点信息成功!"
+            If SkyDataSQLOpr(SQLString) = 0 Then
+                SkyLog = "删除知识点信息成功!"
+            Else
+                SkyLog = "删除知识点信息失败!"
+            End If
             SkyLogInfo(SkyLog, "ID=" & SelectType.ToString)
         End If
         LiteralScript.Text = SkyToolAlertShowMess(SkyLog, SkyToolCurrentUrl())
