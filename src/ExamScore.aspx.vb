@@ -79,7 +79,7 @@ Public Class ExamScore
         If e.Item.ItemType = ListItemType.Item Or e.Item.ItemType = ListItemType.EditItem Or e.Item.ItemType = ListItemType.AlternatingItem Then
             Dim lc As String
             Dim msg As String
-            lc = e.Item.Cells(4).Text.ToString
+            lc = HttpUtility.JavaScriptStringEncode(e.Item.Cells(4).Text.ToString)
             msg = "您确实要进入学生〖" & lc & "〗的成绩详细信息界面吗？"
             Dim lcheck As System.Web.UI.WebControls.HyperLink
             lcheck = e.Item.Cells(10).Controls(0)
