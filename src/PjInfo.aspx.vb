@@ -153,6 +153,10 @@ Public Class PjInfo
         For i = 0 To UBound(IdArr)
             m = "rad" & IdArr(i)
             TipsArrStr = SkyToolReplaceBadR(Request.Form(m))
+            If TipsArrStr = "" Then
+                LiteralScript.Text = SkyToolAlertMessage("请完成所有评价项目后再保存！")
+                Exit Sub
+            End If
             perc &= TipsArrStr.ToString & "*"
             '-----------------------------------
             AddArr += CInt(TipsArrStr)
@@ -176,13 +180,14 @@ Public Class PjInfo
         strArr(9) = SkyToolReplaceBadR(Request.UserHostAddress.ToString())
         strArr(10) = Session(SkyUserType)
         '------------------------------------
-        i = 0
+        i = SkyDataSQLExecuteScalar("Select Count(*) From " & Tname & " Where SkyCID='" & strArr(1) & "'" & _
+                   " And InUserID='" & strArr(7) & "' And InUserType=" & strArr(10))
         If i = 0 Then
             TipsArr = "Insert Into " & Tname & "(SkyCID,SkyCName,UserID,UserName,"
             TipsArr &= "SkyCorse,SkyCorseInt,InUserID,InUserName,SkyIP,InUserType)"
             '----------------------------------------------
-            TipsArr &= " Values('" & strArr(1) & "','" & strArr(2) & "','" & strArr(3) & "','" & strArr(4) & "','"
-            TipsArr &= strArr(5) & "','" & strArr(6) & "','" & strArr(7) & "','" & strArr(8) & "','" & strArr(9) & "','" & strArr(10) & "')"
+            TipsArr &= " Values('" & strArr(1) & "','" & strArr(2) & "','" & strArr(3) & "','" & Replace(strArr(4), "'", "''") & "','"
+            TipsArr &= strArr(5) & "','" & strArr(6) & "','" & strArr(7) & "','" & Replace(strArr(8), "'", "''") & "','" & strArr(9) & "','" & strArr(10) & "')"
             '---------------------------------------
             i = SkyDataSQLOpr(TipsArr)
             If i = 0 Then
