@@ -190,8 +190,8 @@ Public Class PjList
             Dim SkyUserType As Integer
             ' These values come from the grid's cell text as it was bound, so d, e and f carry the
             ' looked-up names rather than the IDs.
-            R_XML = "&a=" + CType(e.Item.Cells(2).Text.ToString, String) + "&b=" + CType(e.Item.Cells(3).Text.ToString, String) + "&c=" + CType(e.Item.Cells(4).Text.ToString, String) + "&d=" + CType(e.Item.Cells(5).Text.ToString, String) + "&e=" + CType(e.Item.Cells(6).Text.ToString, String)
-            R_XML = R_XML + "&f=" + CType(e.Item.Cells(7).Text.ToString, String) + "&g=" + CType(e.Item.Cells(8).Text.ToString, String)
+            R_XML = "&a=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(2))) + "&b=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(3))) + "&c=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(4))) + "&d=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(5))) + "&e=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(6)))
+            R_XML = R_XML + "&f=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(7))) + "&g=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(8)))
             SkyUserType = Session(Me.SkyUserType)
             If SkyUserType = 1 Then
 
