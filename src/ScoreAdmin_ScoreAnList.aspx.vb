@@ -206,11 +206,11 @@ Public Class ScoreAdmin_ScoreAnList
         SkyID = e.Item.Cells(0).Text.ToString()
         If e.CommandName.ToLower = "admin" Then
             Dim SkyStr As String
-            SkyStr = "&a=" & e.Item.Cells(2).Text.ToString & "&b=" & e.Item.Cells(3).Text.ToString & _
-            "&c=" & e.Item.Cells(4).Text.ToString & "&d=" & e.Item.Cells(5).Text.ToString & _
-            "&e=" & e.Item.Cells(6).Text.ToString
-            SkyStr = SkyStr & "&f=" & e.Item.Cells(7).Text.ToString & _
-                     "&g=" & e.Item.Cells(10).Text.ToString
+            SkyStr = "&a=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(2))) & "&b=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(3))) & _
+            "&c=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(4))) & "&d=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(5))) & _
+            "&e=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(6)))
+            SkyStr = SkyStr & "&f=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(7))) & _
+                     "&g=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(10)))
             Response.Redirect("ScoreAdmin_ScoreAn.aspx?ID=" & SkyID.ToString & SkyStr)
             Exit Sub
         End If
@@ -311,6 +311,7 @@ Public Class ScoreAdmin_ScoreAnList
                 SkyStrSql = SkyStrSql & " And Id=" & Val(SkyArr(4))
                 SkyStrSqlCount = SkyStrSqlCount & " And Id=" & Val(SkyArr(4))
             Else
+                If Not System.Text.RegularExpressions.Regex.IsMatch(SkyArr(3), "^\w+$") Then Exit Sub
                 SkyStrSql = SkyStrSql & " And " & SkyArr(3) & " Like '%" & SkyArr(4).Replace("'", "''") & "%'"
                 SkyStrSqlCount = SkyStrSqlCount & " And " & SkyArr(3) & " Like '%" & SkyArr(4).Replace("'", "''") & "%'"
             End If
