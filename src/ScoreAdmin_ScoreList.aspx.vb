@@ -179,8 +179,8 @@ Public Class ScoreAdmin_ScoreList
         Dim ID, strx As String
 
         ID = e.Item.Cells(0).Text.ToString
-        strx = "&a=" & e.Item.Cells(2).Text.ToString & "&b=" & e.Item.Cells(3).Text.ToString & "&c=" & e.Item.Cells(4).Text.ToString & "&d=" & e.Item.Cells(5).Text.ToString & "&e=" & e.Item.Cells(6).Text.ToString
-        strx = strx & "&f=" & e.Item.Cells(7).Text.ToString & "&g=" & e.Item.Cells(10).Text.ToString
+        strx = "&a=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(2))) & "&b=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(3))) & "&c=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(4))) & "&d=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(5))) & "&e=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(6)))
+        strx = strx & "&f=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(7))) & "&g=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(10)))
         If e.CommandName.ToLower = "admin" Then
 
             Response.Redirect("ScoreAdmin_ScoreInfo.aspx?ID=" & ID.ToString & strx)
@@ -334,7 +334,7 @@ Public Class ScoreAdmin_ScoreList
                 Next
             End If
         Catch ex As Exception
-            Response.Write(ex.ToString())
+            LiteralScript.Text = SkyToolAlertMessage("加载班级失败!")
         End Try
     End Function
 End Class
