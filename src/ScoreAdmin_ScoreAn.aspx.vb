@@ -90,8 +90,8 @@ Public Class ScoreAdmin_ScoreAn
         Dim DS_ As Data.DataRow() = Ds.Tables(Table).Select("SkyCID='" & Cid & "'")
         Dim Zg As String = DS_(0).Item("ScoreZh")
         Dim Zd As String = DS_(UBound(DS_)).Item("ScoreZh")
-        LtZG.Text = "<font color='#FF0000' title='" & DS_(0).Item("UserName") & "'>" & Zg.ToString & "</font>"
-        LTZD.Text = "<font color='#0000FF' title='" & DS_(UBound(DS_)).Item("UserName") & "'>" & Zd.ToString & "</font>"
+        LtZG.Text = "<font color='#FF0000' title='" & Server.HtmlEncode(DS_(0).Item("UserName").ToString) & "'>" & Zg.ToString & "</font>"
+        LTZD.Text = "<font color='#0000FF' title='" & Server.HtmlEncode(DS_(UBound(DS_)).Item("UserName").ToString) & "'>" & Zd.ToString & "</font>"
         Dim Num_ As String = UBound(DS_) + 1
         LTall.Text = Num_.ToString
         '总分,平均分
@@ -141,7 +141,7 @@ Public Class ScoreAdmin_ScoreAn
         Dim Nd4 As Integer = UBound(DSh___) + 1
         L6.Text = RetTable(Nd4, Num_, "6.jpg")
 
-        LitNow.Text = Date.UtcNow.ToString
+        LitNow.Text = Now.ToString
     End Function
     Public Function RetTable(ByVal Sj As Integer, ByVal Z As Integer, ByVal Pic As String) As String
         Dim Str, Str_ As String
