@@ -112,7 +112,7 @@ Public Class Admin_StudentAuto
         Next
       End If
     Catch ex As Exception
-      Response.Write(ex.ToString)
+      LiteralScript.Text = SkyToolAlertMessage("班级信息读取失败!")
     End Try
 
   End Function
@@ -161,8 +161,8 @@ Public Class Admin_StudentAuto
     Dim SkySUC As Integer = 0
     Dim SkyERR As Integer = 0
     '显示成功的数量,增加实例化方法
-    Dim SkyStuNum(100) As String '这是学生编号
-    Dim SkyStuMess(100) As String '显示成功失败信息
+    Dim SkyStuNum(Math.Max(100, CInt(SkyVal(5)))) As String '这是学生编号
+    Dim SkyStuMess(Math.Max(100, CInt(SkyVal(5)))) As String '显示成功失败信息
     Dim SkyStuStr As String = ""
     For skyi = CInt(SkyVal(4)) To CInt(SkyVal(5))
       SkyStuStr = SkyVal(3) & NumTostr(skyi)
@@ -183,9 +183,9 @@ Public Class Admin_StudentAuto
     Next
     '批量增加后,默认传入的班级将不允许再使用此功能
     TName = "SkyClass"
-    SQL = "Update " & TName & " Set SkyAutoNum=" & CInt(SkyVal(5)).ToString & " Where SkyCID='" & SqlText(SkyVal(3)) & "'"
+    SQL = "Update " & TName & " Set SkyAutoNum=" & SkySUC.ToString & " Where SkyCID='" & SqlText(SkyVal(3)) & "'"
     SkyDataSQLOpr(SQL)
-    Skystr = "系统提示 增加" & SkyVal(5) & "个学生信息!\n成功数量:" & SkySUC.ToString & "人 失败数量:" & SkyERR.ToString & "人\n学号分别是:\n" & SkyMess & "\n请注意\n班级:" & SkyVal(11) & "-" & SkyVal(12) & "不能在使用批量增加学生功能了"
+    Skystr = "系统提示 增加" & (SkySUC + SkyERR).ToString & "个学生信息!\n成功数量:" & SkySUC.ToString & "人 失败数量:" & SkyERR.ToString & "人\n学号分别是:\n" & SkyMess & "\n请注意\n班级:" & SkyVal(11) & "-" & SkyVal(12) & "不能在使用批量增加学生功能了"
     SkyLog = "批量增加学生"
     SkyLogInfo(SkyLog, Skystr)
     LiteralScript.Text = SkyToolAlertShowMess(Skystr, "Admin_Student.aspx")
