@@ -95,7 +95,7 @@ Partial Public Class studentExamPapers : Inherits PriteTecSoft
 
             Dim TCell As TableCell
             '修改
-            Nstr = CType(e.Item, TableRow).Cells(2).Text.ToString
+            Nstr = HttpUtility.JavaScriptStringEncode(CType(e.Item, TableRow).Cells(2).Text.ToString)
             StrTitle = "您确实要进入修改试卷〖" & Nstr & "〗信息界面吗？"
             TCell = CType(e.Item, TableRow).Cells(10)
             ' The cast throws if the first control is not a HyperLink. A false confirm cancels the
