@@ -99,7 +99,7 @@ Partial Public Class studentExamScore : Inherits PriteTecSoft
 
             Dim TCell As TableCell
             '详细信息
-            Nstr = CType(e.Item, TableRow).Cells(4).Text.ToString
+            Nstr = HttpUtility.JavaScriptStringEncode(CType(e.Item, TableRow).Cells(4).Text.ToString)
             StrTitle = "您确实要进入学生〖" & Nstr & "〗的成绩详细信息界面吗？"
             TCell = CType(e.Item, TableRow).Cells(10)
             ' The cast throws if the first control is not a HyperLink.
