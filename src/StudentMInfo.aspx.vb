@@ -196,7 +196,7 @@ Public Class StudentMInfo
             SQLString = SQLString & ",WorkPost='" & StrExtArray(16) & "'"
             SQLString = SQLString & " Where UserID='" & WhereID & "'"
             IsOk = SkyDataSQLOpr(SQLString)
-            If IsOk = 0 Then TmpString = "系统提示 修改" & StrArray(3) & "成功" Else TmpString = "系统提示 修改" & StrArray(3) & "失败" : Response.Write(SQLString) : Response.End()
+            If IsOk = 0 Then TmpString = "系统提示 修改" & StrArray(3) & "成功" Else TmpString = "系统提示 修改" & StrArray(3) & "失败"
         Else
             SQLString = "Insert Into " & TName & "(SkyDepart,SkyClass,UserID,UserPwd,UserName,UserInd"     ''SQL语句
             SQLString = SQLString & ",UserXZ,UserCS,UserMz,UserIn,UserSex,"
@@ -206,7 +206,7 @@ Public Class StudentMInfo
             SQLString = SQLString & "','" & StrExtArray(4) & "','" & StrExtArray(5) & "','" & StrExtArray(6) & "','" & StrExtArray(7) & "','" & StrExtArray(8) & "','" & StrExtArray(9) & "','" & StrExtArray(10)
             SQLString = SQLString & "','" & StrExtArray(11) & "','" & StrExtArray(12) & "','" & StrExtArray(13) & "','" & StrExtArray(14) & "','" & StrExtArray(15) & "','" & StrExtArray(16) & "','" & StrExtArray(17) & "')"
             IsOk = SkyDataSQLOpr(SQLString)
-            If IsOk = 0 Then TmpString = "系统提示 增加" & StrArray(3) & "成功" Else TmpString = "系统提示 增加" & StrArray(3) & "失败" : Response.Write(SQLString) : Response.End()
+            If IsOk = 0 Then TmpString = "系统提示 增加" & StrArray(3) & "成功" Else TmpString = "系统提示 增加" & StrArray(3) & "失败"
         End If
         LiteralScript.Text = CStr(SkyToolAlertShowMess(TmpString, SkyToolCurrentUrl()))
     End Sub
@@ -245,7 +245,7 @@ Public Class StudentMInfo
                 DrpBj.Items.Add(newi)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString())
+            LiteralScript.Text = SkyToolAlertMessage("加载班级列表失败")
         End Try
     End Function
 
