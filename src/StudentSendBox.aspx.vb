@@ -100,7 +100,7 @@ Public Class StudentSendBox
                     signRead = signRead + 1
                 Else
                     tempID = tempID + 1
-                    Response.Write(myRead)
+                    Response.Write(Server.HtmlEncode(tempRecipient(i)))
                 End If
 
             Next
