@@ -156,8 +156,8 @@ Partial Public Class TeacherCxjg
 
         Select Case e.CommandName.ToLower
             Case "admin"
-                Dim StrReadPage As String = "&a=" + CType(e.Item.Cells(2).Text, String) + "&b=" + CType(e.Item.Cells(3).Text, String) + "&c=" + CType(e.Item.Cells(4).Text, String) + "&d=" + CType(e.Item.Cells(5).Text, String) + "&e=" + CType(e.Item.Cells(6).Text, String)
-                StrReadPage = StrReadPage + "&f=" + CType(e.Item.Cells(7).Text, String) + "&g=" + CType(e.Item.Cells(8).Text, String)
+                Dim StrReadPage As String = "&a=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(2))) + "&b=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(3))) + "&c=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(4))) + "&d=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(5))) + "&e=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(6)))
+                StrReadPage = StrReadPage + "&f=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(7))) + "&g=" + Server.UrlEncode(SkyToolCellText(e.Item.Cells(8)))
                 Dim UserType As Integer = Session(SkyUserType)
                 StrReadPage = "TeacherCxjgInfo.aspx?ID=" + ID.ToString + StrReadPage
                 Response.Redirect(StrReadPage)
