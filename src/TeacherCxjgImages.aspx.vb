@@ -175,9 +175,9 @@ Public Class TeacherCxjgImages
 
         If TempSkyCommand = "admin" Then
             Dim ttemp As String
-            ttemp = "&a=" & e.Item.Cells(2).Text.ToString & "&b=" & e.Item.Cells(3).Text.ToString & "&c=" & e.Item.Cells(4).ToolTip & _
-                    "&d=" & e.Item.Cells(5).Text.ToString & "&e=" & e.Item.Cells(6).Text.ToString
-            ttemp = ttemp & "&f=" & e.Item.Cells(7).Text.ToString & "&g=" & e.Item.Cells(8).Text.ToString
+            ttemp = "&a=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(2))) & "&b=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(3))) & "&c=" & e.Item.Cells(4).ToolTip & _
+                    "&d=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(5))) & "&e=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(6)))
+            ttemp = ttemp & "&f=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(7))) & "&g=" & Server.UrlEncode(SkyToolCellText(e.Item.Cells(8)))
 
 
             Dim Usertemp As Integer
