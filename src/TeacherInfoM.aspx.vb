@@ -214,8 +214,6 @@ Public Class TeacherInfoM
                 Info = "系统提示 修改" & SC(3) & "成功"
             Else
                 Info = "系统提示 修改" & SC(3) & "失败"
-                Response.Write(SQL)
-                Response.End()
             End If
         Else
             '新用户
@@ -227,8 +225,6 @@ Public Class TeacherInfoM
                 Info = "系统提示 增加" & SC(3) & "成功"
             Else
                 Info = "系统提示 增加" & SC(3) & "失败"
-                Response.Write(SQL)
-                Response.End()
             End If
         End If
         Application("SkyTeacher") = Nothing
