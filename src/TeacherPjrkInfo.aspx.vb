@@ -167,6 +167,10 @@ Public Class TeacherPjrkInfo
 
             RadT = "rad" & T_List(i)
             RadV = SkyToolReplaceBadR(Request.Form(RadT))
+            If RadV = "" Then
+                LiteralScript.Text = SkyToolAlertMessage("请完成所有评价项目后再保存！")
+                Exit Sub
+            End If
             ListValue = ListValue + RadV.ToString + "*"
 
             j = j + CInt(RadV)
@@ -190,15 +194,18 @@ Public Class TeacherPjrkInfo
         RequestListName(9) = SkyToolReplaceBadR(Request.UserHostAddress.ToString)
         RequestListName(10) = Session(SkyUserType)
 
-        N = 0
+        SqlStr = "Select Count(*) From " & TName & " Where SkyCID='" & RequestListName(1) & _
+        "' And InUserID='" & RequestListName(7) & "' And InUserType=" & RequestListName(10)
+
+        N = CInt(SkyDataSQLExecuteScalar(SqlStr))
 
         If N = 0 Then
             SqlStr = "Insert Into " & TName & _
                        "(SkyCID,SkyCName,UserID,UserName,"
             SqlStr = SqlStr & "SkyCorse,SkyCorseInt,InUserID,InUserName,SkyIP,InUserType)"
             SqlStr = SqlStr & " Values('" & RequestListName(1) & "','" & RequestListName(2) & "','" & RequestListName(3) & _
-            "','" & RequestListName(4) & "','" & RequestListName(5) & "','" & RequestListName(6) & "','" & _
-            RequestListName(7) & "','" & RequestListName(8) & "','" & RequestListName(9) & "','" & _
+            "','" & Replace(RequestListName(4), "'", "''") & "','" & RequestListName(5) & "','" & RequestListName(6) & "','" & _
+            RequestListName(7) & "','" & Replace(RequestListName(8), "'", "''") & "','" & RequestListName(9) & "','" & _
             RequestListName(10) & "')"
             N = SkyDataSQLOpr(SqlStr)
 
