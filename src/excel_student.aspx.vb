@@ -164,7 +164,7 @@ Public Class excel_student
                         SkyBackSum = SkyBackSum + 1
                         Dr = ds.Tables(m_TName).NewRow
                         '按列逐个对应到数据表字段。
-                        For j = 0 To m_Dt.Columns.Count - 2
+                        For j = 0 To m_Dt.Columns.Count - 1
                             m_ColumnName = m_Dt.Columns(j).ColumnName.ToString
                             TbName = SkyData.SkyCETName(m_TName, m_ColumnName)
                             If TbName <> "" Then
