@@ -252,7 +252,7 @@ Partial Public Class pjAdmin_Teacher
             Me.SkyLogInfo("学生评价等级", SkyOp)
         Else
             LiteralScript.Text = Me.SkyToolAlertShowMess(SkyOp + "增加评价失败", Me.SkyToolCurrentUrl)
-            Response.Write(SkySql)
+            Me.SkyLogInfo(SkyOp + "失败", "SkySql=" & SkySql)
         End If
 
 
