@@ -124,7 +124,7 @@ Public Class Admin_Term
                 '提示
                 str = "使[" & strField & "]为默认学期"
                 lnkbutton.ToolTip = str
-                str = "系统提示您:您确实要使[" & strField & "]为默认学期吗?"
+                str = "系统提示您:您确实要使[" & HttpUtility.JavaScriptStringEncode(strField) & "]为默认学期吗?"
                 lnkbutton.Attributes.Add("onclick", "return confirm('" & str & "');")
             End If
         End If
