@@ -179,13 +179,13 @@ Public Class TeacherCxjgPrint
             ' Cells 2 to 8 are passed as query values a to g in column order. The a to g names
             ' must stay in step with what TeacherCxjgInfo.aspx reads. Cell 4 shows the teacher's name, so c
             ' takes the teacher ID kept in its tooltip.
-            AS_Str = "&a=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(2).Text.ToString
-            AS_Str = AS_Str + "&b=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(3).Text.ToString
+            AS_Str = "&a=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(2)))
+            AS_Str = AS_Str + "&b=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(3)))
             AS_Str = AS_Str + "&c=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(4).ToolTip
-            AS_Str = AS_Str + "&d=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(5).Text.ToString
-            AS_Str = AS_Str + "&e=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(6).Text.ToString
-            AS_Str = AS_Str + "&f=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(7).Text.ToString
-            AS_Str = AS_Str + "&g=" + CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(8).Text.ToString
+            AS_Str = AS_Str + "&d=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(5)))
+            AS_Str = AS_Str + "&e=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(6)))
+            AS_Str = AS_Str + "&f=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(7)))
+            AS_Str = AS_Str + "&g=" + Server.UrlEncode(SkyToolCellText(CType(e.Item, System.Web.UI.WebControls.TableRow).Cells(8)))
             usertype = Session(SkyUserType)
             zsql = "TeacherCxjgInfo.aspx?ID=" + ArtID.ToString + AS_Str
             Response.Redirect(zsql)
