@@ -118,9 +118,10 @@ Partial Class report_Class
         If SkySearchKey = "" Then Exit Sub
         TName = "SkyClass"
         If SkySearchType = "ID" Then
-            If Not IsNumeric(SkySearchKey) Then Exit Sub
-            strSQL = "Select * From " + TName + " Where iD=" + SkySearchKey.Trim() + " Order by ID Desc"
-            strCount = "Select Count(*) From " + TName + " Where iD=" + SkySearchKey.Trim() + ""
+            Dim RowID As Long
+            If Not Long.TryParse(SkySearchKey, RowID) Then Exit Sub
+            strSQL = "Select * From " + TName + " Where iD=" + RowID.ToString + " Order by ID Desc"
+            strCount = "Select Count(*) From " + TName + " Where iD=" + RowID.ToString + ""
         Else
             Dim dsColumns As DataSet = SkyDataCreateDs("Select * From " & TName & " Where 1=0", TName)
             If Not dsColumns.Tables(TName).Columns.Contains(SkySearchType) Then Exit Sub
