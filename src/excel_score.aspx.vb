@@ -148,7 +148,7 @@ Public Class excel_score
                     SkyDBruningInt = SkyDBruningInt + 1
                     SkyNewSelctDR = SkySelectDs.Tables(SelleDexID).NewRow
 
-                    For SkyColIndex = 0 To SkyExcelDBDt.Columns.Count - 2
+                    For SkyColIndex = 0 To SkyExcelDBDt.Columns.Count - 1
                         SkyCT = SkyExcelDBDt.Columns(SkyColIndex).ColumnName.ToString
                         SkyKeyChinaID = SkySharedDB.SkyCETName(SelleDexID, SkyCT)
                         If SkyKeyChinaID <> "" Then
