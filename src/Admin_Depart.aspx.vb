@@ -91,10 +91,10 @@ Public Class Admin_Depart
         RID = CType(e.Item.Cells(0), TableCell).Text.ToString
         If e.CommandName.ToLower = "modify" Then
             Btn2.Enabled = True
-            TxtTerm2.Text = CType(e.Item.Cells(3), TableCell).Text.ToString.Trim
+            TxtTerm2.Text = SkyToolCellText(e.Item.Cells(3)).Trim
 
-            TxtShowID2.Text = CType(e.Item.Cells(4), TableCell).Text.ToString.Trim
-            TxtDID2.Text = CType(e.Item.Cells(2), TableCell).Text.ToString.Trim
+            TxtShowID2.Text = SkyToolCellText(e.Item.Cells(4)).Trim
+            TxtDID2.Text = SkyToolCellText(e.Item.Cells(2)).Trim
 
             TxtTerm2.ToolTip = RID
             LiteralScript.Text = ""

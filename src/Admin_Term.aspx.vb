@@ -141,10 +141,10 @@ Public Class Admin_Term
                 ' The ID is kept in both TxtTermID2 and the ToolTip, and Btn2_Click reads the
                 ' ToolTip.
                 TxtTermID2.Text = lngid
-                TxtTerm2.Text = e.Item.Cells(3).Text.ToString.Trim
-                TxtShowID2.Text = e.Item.Cells(4).Text.ToString.Trim
+                TxtTerm2.Text = SkyToolCellText(e.Item.Cells(3)).Trim
+                TxtShowID2.Text = SkyToolCellText(e.Item.Cells(4)).Trim
                 TxtTerm2.ToolTip = lngid
-                TxtTime2.Text = e.Item.Cells(5).Text.ToString.Trim
+                TxtTime2.Text = SkyToolCellText(e.Item.Cells(5)).Trim
                 ' Clears any earlier alert script so it is not shown again on this postback.
                 LiteralScript.Text = ""
             Case "skymain"

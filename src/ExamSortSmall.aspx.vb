@@ -107,8 +107,8 @@ Public Class ExamSortSmall
         Dim itemIndex As String = e.Item.Cells(0).Text.ToString
         If CType(e.CommandName, String).ToLower = "modify" Then '标志
             Btn2.Enabled = True
-            TxtTerm2.Text = e.Item.Cells(2).Text.ToString.Trim
-            TxtShowID2.Text = e.Item.Cells(3).Text.ToString.Trim
+            TxtTerm2.Text = SkyToolCellText(e.Item.Cells(2)).Trim
+            TxtShowID2.Text = SkyToolCellText(e.Item.Cells(3)).Trim
             Dim ii As Integer
             Dim strtempparentid As String = e.Item.Cells(6).Text.ToString.Trim
             Drp2.ClearSelection()

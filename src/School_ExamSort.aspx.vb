@@ -118,8 +118,8 @@ Public Class ExamSort
         Dim ArtID As String = CType(e.Item.Cells(0), TableCell).Text.ToString()
         If e.CommandName.ToLower = "modify" Then '判断是否是编辑链接
             Btn2.Enabled = True
-            TxtTerm2.Text = CType(e.Item.Cells(2), TableCell).Text.ToString().Trim()
-            TxtShowID2.Text = CType(e.Item.Cells(3), TableCell).Text.ToString().Trim()
+            TxtTerm2.Text = SkyToolCellText(e.Item.Cells(2)).Trim()
+            TxtShowID2.Text = SkyToolCellText(e.Item.Cells(3)).Trim()
             TxtTerm2.ToolTip = ArtID
             LiteralScript.Text = ""
         End If
