@@ -162,7 +162,7 @@ Public Class AdminMenu
             Else
                 NoOk = NoOk + 1
                 ' For rejected rows SQL is empty, so nothing is written.
-                Response.Write(SQL)
+                Response.Write(Server.HtmlEncode(SQL))
             End If
         Next
         ' VB does not treat "\n" as an escape; it passes on as a backslash and an n.

@@ -359,7 +359,7 @@ Public Class Admin_Teacher
                 SqlOK = SqlOK + 1
             Else
                 SqlNo = SqlNo + 1
-                Response.Write(Sql)
+                Response.Write(Server.HtmlEncode(Sql))
             End If
         Next
         Application("SkyTeacher") = Nothing

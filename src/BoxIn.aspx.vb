@@ -91,7 +91,7 @@ Public Class BoxIn
                     SkySucc = SkySucc + 1
                 Else
                     SkyFail = SkyFail + 1
-                    Response.Write(SkyInfo)
+                    Response.Write(Server.HtmlEncode(SkyInfo))
                 End If
             Next
             SkyMsg = "发送内部信息提示\n"

@@ -103,7 +103,7 @@ Public Class EvaluationGroupManage
         If Temp_Value_Com = 0 Then
             LiteralScript.Text = CType(SkyToolAlertShowMess(Temp_SQLStr_Info & "成功", "evaluationgroup.aspx"), String)
         Else
-            Response.Write(Temp_SQLStr)
+            Response.Write(Server.HtmlEncode(Temp_SQLStr))
             LiteralScript.Text = SkyToolAlertMessage(Temp_SQLStr_Info & "失败")
         End If
         Call SkyLogInfo(Temp_SQLStr_Info)

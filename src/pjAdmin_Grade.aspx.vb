@@ -154,7 +154,7 @@ Public Class pjAdmin_Grade
             SkyLogInfo("评价等级", ActionNname)
         Else
             LiteralScript.Text = SkyToolAlertMessage(ActionNname & "增加评价失败")
-            Response.Write(SqlStr)
+            Response.Write(Server.HtmlEncode(SqlStr))
         End If
     End Sub
 
