@@ -196,7 +196,7 @@ Public Class Admin_CourseInfo
             Next
 
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
 
     End Function
@@ -231,7 +231,7 @@ Public Class Admin_CourseInfo
             Next
 
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载教师信息失败！")
         End Try
 
     End Function

@@ -338,7 +338,7 @@ Public Class Admin_CourseInfoM
         Catch ex As Exception
             ' Errors are written into the page, and the list keeps whatever items were added
             ' before the failure.
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
 
     End Function
@@ -370,7 +370,7 @@ Public Class Admin_CourseInfoM
                 DropTeacher.Items.Add(LI)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载教师信息失败！")
         End Try
     End Function
     Private Sub DrpYx_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DrpYx.SelectedIndexChanged

@@ -318,7 +318,7 @@ Public Class Admin_Teacher
                 Next
             End If
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 #End Region

@@ -288,7 +288,7 @@ Public Class ExamPapersSort
                 DrpBj.Items.Add(Ts)
             Next
         Catch ex As System.Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 
@@ -321,7 +321,7 @@ Public Class ExamPapersSort
                 DrpSkyCourse.Items.Add(Ts)
             Next
         Catch ex As System.Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载课程信息失败！")
         End Try
     End Function
 

@@ -370,7 +370,7 @@ Public Class ScoreAdmin_ScoreAnList
                 DrpBj.Items.Add(li)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 

@@ -226,7 +226,7 @@ Public Class ScoreAdmin_ScoreClassImages
                 Next
             End If
         Catch ex As Exception
-            Response.Write(ex.ToString())
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
     Private Function DataB(ByVal Sql As String, ByVal a() As String) As DataTable

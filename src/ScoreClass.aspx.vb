@@ -173,7 +173,7 @@ Partial Class ScoreAdmin_ScoreClass
                 DrpBj.Items.Add(objli)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString())
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 

@@ -1685,7 +1685,7 @@ Public Class PriteTecSoft
                 Drp.Items.Add(ListItem1)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            Response.Write(SkyToolAlertMessage("加载班级信息失败！"))
         End Try
 
     End Function
@@ -1718,7 +1718,7 @@ Public Class PriteTecSoft
                 Drp.Items.Add(ListItem1)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            Response.Write(SkyToolAlertMessage("加载课程信息失败！"))
         End Try
 
     End Function
@@ -1747,7 +1747,7 @@ Public Class PriteTecSoft
                 Drp.Items.Add(ListItem1)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            Response.Write(SkyToolAlertMessage("加载课程信息失败！"))
         End Try
 
     End Function

@@ -104,7 +104,7 @@ Public Class TsCouserStudent
         Catch ex As Exception
             ' Errors are written to the response, and the list keeps the entries added before the
             ' failure.
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
     Private Sub DrpYx_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DrpYx.SelectedIndexChanged

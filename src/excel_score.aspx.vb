@@ -77,7 +77,7 @@ Public Class excel_score
                 DrpClass.Items.Add(SkyItemi)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 

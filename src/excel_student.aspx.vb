@@ -96,7 +96,7 @@ Public Class excel_student
                 DrpClass.Items.Add(ItemT)
             Next
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
 

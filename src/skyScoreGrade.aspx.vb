@@ -284,7 +284,7 @@ Public Class ScoreAdmin_HeightSearch
             End If
         Catch ex As Exception
             ' Errors are written into the page instead of being rethrown.
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载班级信息失败！")
         End Try
     End Function
     '=================================
@@ -320,7 +320,7 @@ Public Class ScoreAdmin_HeightSearch
                 Next
             End If
         Catch ex As Exception
-            Response.Write(ex.ToString)
+            LiteralScript.Text = SkyToolAlertMessage("加载课程信息失败！")
         End Try
     End Function
     '====================================
