@@ -53,10 +53,10 @@ Public Class Admin_Course
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyShowDefaultInfo()
             SkyInitDepart()

@@ -51,8 +51,8 @@ Public Class Admin_CourseInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then SkySQLErrorInit()
 
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             BtnOk.Attributes.Add("onclick", "return SkyCourse()")
 
             DrpSkyCType.Attributes.Add("onChange", "SkyCourseChange(this);")

@@ -48,9 +48,9 @@ Public Class Admin_CourseInfoM
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not IsPostBack Then SkySQLErrorInit()
+        '验证用户是不是登陆系统
+        SkyUserJWCLogin()
         If Not IsPostBack Then
-            '验证用户是不是登陆系统
-            SkyUserJWCLogin()
             ' If the client function SkyCourseM returns false, the browser does not post the form.
             BtnOk.Attributes.Add("onclick", "return SkyCourseM()")
             DrpSkyCType.Attributes.Add("onChange", "SkyCourseChange(this);")

@@ -46,9 +46,9 @@ Public Class Admin_Depart
         If Not Page.IsPostBack Then '保证只涉及一次 '这里不能采用a<>""
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyShowDefaultInfo()
 

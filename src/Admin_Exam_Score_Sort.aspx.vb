@@ -22,8 +22,8 @@ Partial Public Class ExamScoreSort
             ' Runs only on the first request, not on postbacks.
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Me.Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowFpage()
             SkyShowDefaultInfo()
         End If

@@ -43,9 +43,9 @@ Public Class AdminLoginLog
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyShowDefaultInfo() '恢复上次搜索
         End If

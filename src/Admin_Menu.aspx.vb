@@ -45,9 +45,9 @@ Public Class AdminMenu
             ' ViewState, which BtnSave_Click reads.
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
         End If
     End Sub

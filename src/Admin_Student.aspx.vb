@@ -23,8 +23,8 @@ Public Class Admin_Student
         If Me.Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Me.Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowFpage()
             SkyShowDefaultInfo()
             SkyInitDepart()

@@ -30,11 +30,11 @@ Public Class Admin_Teacher
             SkySQLErrorInit()
 
         End If
+        '判断登录
+        SkyUserJWCLogin()
+        '判断权限
+        SkyUserJWCLoginAdmin()
         If Me.Page.IsPostBack = False Then
-            '判断登录
-            SkyUserJWCLogin()
-            '判断权限
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyShowDefaultInfo()
             SkyInitDepart()

@@ -61,10 +61,10 @@ Public Class Admin_Term
         If Page.IsPostBack = False Then SkySQLErrorInit()
 
         '在此处放置用户代码以初始化页面
+        ' 登录
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            ' 登录
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             Call ShowFpage()
 
             '显示时间记录限定 

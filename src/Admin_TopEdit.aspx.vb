@@ -39,10 +39,10 @@ Public Class Admin_TopEdit
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ' Jslanvevan() runs on the client first; if it returns false, the postback does
             ' not happen.
             BtnModify.Attributes.Add("onclick", "return Jslanvevan();")

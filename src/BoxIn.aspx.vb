@@ -27,8 +27,8 @@ Public Class BoxIn
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then SkySQLErrorInit()
         '在此处放置用户代码以初始化页面
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             InitUser()
             '##### 列表双击增加
             ListUser.Attributes.Add("ondblclick", "if (this.selectedIndex>=0){addit(this.options[this.selectedIndex].value);}")

@@ -37,9 +37,9 @@ Public Class Admin_Design
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then SkySQLErrorInit()
         '在此处放置初始化 Web 窗体页的用户代码
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             BtnOk.Attributes.Add("onclick", "return Js0451sky();")
             Dim SkyDs As New DataSet
             Dim SkySQL, SkyTable, SkyTmp As String

@@ -50,9 +50,9 @@ Public Class DocumentBigMul
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置清理页面的用户代码
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
-            SkyUserJWCLogin()
         End If
     End Sub
 

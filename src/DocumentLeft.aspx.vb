@@ -24,8 +24,8 @@ Public Class DocumentLeft
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置清理页面的用户代码
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
         End If
         If Not Page.IsPostBack Then
 

@@ -30,8 +30,8 @@ Public Class DocumentListT
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置初始化页的用户代码
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
         End If
 
         Session("MeOpenDir1") = Server.MapPath("/") '获取本地根目录的实际路径

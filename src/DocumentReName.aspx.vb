@@ -20,8 +20,8 @@ Public Class DocumentReName
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then
             '检查权限
+            SkyUserJWCLogin()
             If Page.IsPostBack = False Then
-                SkyUserJWCLogin()
             End If
             '//传入目录时转到文档列表
             Dim qPath As String = Request.QueryString("path")

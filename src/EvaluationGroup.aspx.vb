@@ -46,9 +46,9 @@ Public Class EvaluationGroup
             SkySQLErrorInit()
         End If
         ' The login checks run before ShowFpage, so the grid is filled only after both have run.
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyShowDefaultInfo()
         End If

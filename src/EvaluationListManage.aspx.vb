@@ -24,9 +24,9 @@ Public Class EvaluationListManage
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             SkyLoadDefault()
         End If
     End Sub

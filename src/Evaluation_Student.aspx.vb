@@ -38,9 +38,9 @@ Public Class Evaluation_Student
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             SkyInitCourseType(Me.drpCourseType)
             SkyShowDefaultInfo()
         End If

@@ -48,9 +48,9 @@ Public Class Evaluation_Teacher
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ' Only the dropdown is filled on first load. The grid stays empty until btnGo is
             ' clicked.
             SkyInitCourseType(drpCourseType)

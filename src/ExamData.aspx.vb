@@ -7,8 +7,8 @@ Public Class ExamData
     Protected WithEvents DataArtList As DataGrid
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
             DataArtList.DataSource = SkyDataCreateDT("Select ID,DName From SkyExamData Order By ID Desc", "SkyExamData")
             DataArtList.DataBind()
         End If

@@ -27,10 +27,10 @@ Public Class ExamPapers
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then SkySQLErrorInit()
 
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyInitDepart()
             SkyShowDefaultInfo()

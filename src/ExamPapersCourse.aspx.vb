@@ -19,9 +19,9 @@ Partial Public Class ExamPapersCourse
         If Not Me.Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Not Me.Page.IsPostBack Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
             Me.ShowFpage()
             SkyInitDepart()
             SkyShowDefaultInfo()

@@ -10,9 +10,9 @@ Partial Public Class ExamPapersInfo
     End Sub
 #Region "SkyUserdefine"
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        '验证登录
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            '验证登录
-            SkyUserJWCLogin()
 
             '初始化一些信息
             InitDefaultInfo()

@@ -24,10 +24,10 @@ Public Class ExamPapersShow
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             '添加自己的代码
             '==========================================
-            SkyUserJWCLogin()
             ShowPapersInfo()
             '==========================================
         End If

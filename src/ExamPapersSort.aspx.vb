@@ -26,8 +26,8 @@ Public Class ExamPapersSort
 		If Page.IsPostBack = False Then
             SkySQLErrorInit()
 		End If
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowFpage()
             SkyInitDepart()
             SkyShowDefaultInfo()

@@ -30,11 +30,11 @@ Public Class ExamPoint
         End If
         ' Runs on first load only. The lists are not rebuilt on postbacks, so the user's
         ' selections are kept.
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
             InitExamPointDrp(Drp1)
             InitExamPointDrp(Drp2)
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             InitExamPointList(ListBoxInfo)
             ' The client function's return value decides whether the postback happens; returning
             ' false cancels it.

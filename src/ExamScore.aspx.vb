@@ -25,10 +25,10 @@ Public Class ExamScore
             SkySQLErrorInit()
         End If
 
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
 
             Me.ShowFpage()
 

@@ -19,8 +19,8 @@ Public Class ExamScoreInfo
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
 
             SkyGetUserScore()
         End If

@@ -38,8 +38,8 @@ Public Class ExamScoreShow
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
+        SkyUserJWCLogin()
         If Me.Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowPapersInfo()
         End If
     End Sub

@@ -27,10 +27,10 @@ Public Class ExamSortSmall
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
 
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
 
             SkyInitExamSort(Drp1)
             SkyInitExamSort(Drp2)

@@ -32,8 +32,8 @@ Public Class PjInfo
             SkySQLErrorInit()
         End If
 
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowFpage()
             GoUrlInfo()
 

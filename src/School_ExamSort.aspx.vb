@@ -46,9 +46,9 @@ Public Class ExamSort
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             '分页数据显示
             ShowFpage()
             '默认信息的设置

@@ -27,8 +27,8 @@ Public Class ScoreAdmin_ScoreAnList
             SkySQLErrorInit()
         End If
 
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
             SkyUserJwcNoUser()
             ShowFpage()
             SkyShowDefaultInfo()

@@ -30,9 +30,9 @@ Public Class ScoreAdmin_ScoreImages
        Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
            '在此处放置用户代码以初始化页面
 
+           SkyUserJWCLogin()
            If Not Page.IsPostBack Then
                SkySQLErrorInit()
-               SkyUserJWCLogin()
                SkyUserJwcNoUser()
                SkyShowDefaultInfo()
            Else

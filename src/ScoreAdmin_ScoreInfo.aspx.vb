@@ -27,6 +27,7 @@ Partial Public Class ScoreAdmin_ScoreInfo
 #End Region 
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
             '************************************************************************************
             '第一步：SQL注射屏蔽
@@ -35,7 +36,6 @@ Partial Public Class ScoreAdmin_ScoreInfo
             '************************************************************************************
             '第二步：普通权限的登录
             '************************************************************************************
-            SkyUserJWCLogin()
             '************************************************************************************
             '第三步：专于该页的用户安全检查
             '************************************************************************************

@@ -28,8 +28,8 @@ Public Class ScoreAdmin_ScoreList
             SkySQLErrorInit()
         End If
         '在此处放置用户代码以初始化页面
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
             ShowFpage()
             SkyShowDefaultInfo()
             SkyInitDepart()

@@ -26,12 +26,12 @@ Public Class ScoreAdmin_ScoreSort
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             '数据库连接错误重定向
             SkySQLErrorInit()
             '====================================================================
             '用户类型初始化验证
-            SkyUserJWCLogin()
             SkyUserJwcNoUser()
             '====================================================================
             '初始化页面显示

@@ -61,8 +61,8 @@ Partial Class ScoreAdmin_ScoreClass
         If Not Page.IsPostBack Then	'判断初始化sql错误情况
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()  '判断用户是否有权限登录（用户登录信息不能为空）
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()  '判断用户是否有权限登录（用户登录信息不能为空）
             SkyInitDepart()    '页面初始化
             SkyShowDefaultInfo()	'无参数提示信息
         End If

@@ -34,8 +34,8 @@ Public Class TeacherCxjgPrint
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
             ' The term list must be filled before NewJSScourse reads DropTerm's selected value.
             Call SkyInitTerm(DropTerm)
             Call NewJSScourse()

@@ -23,9 +23,9 @@ Partial Public Class studentExamScore : Inherits PriteTecSoft
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Not Page.IsPostBack Then SkySQLErrorInit()
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
             ShowFpage()
 
             '*****************************************************************

@@ -23,9 +23,9 @@ Partial Public Class TeacherCxjg
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        ' The login check runs before any record is read or shown.
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            ' The login check runs before any record is read or shown.
-            SkyUserJWCLogin()
             Call ShowFpage()
         End If
 

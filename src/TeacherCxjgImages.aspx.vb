@@ -22,8 +22,8 @@ Public Class TeacherCxjgImages
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
 
             SkyInitTerm(DropTerm)
             NewJSScourse()

@@ -52,8 +52,8 @@ Public Class TeacherCxjgInfo
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             GoUrlInfo()
         End If
     End Sub

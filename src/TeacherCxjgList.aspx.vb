@@ -23,9 +23,9 @@ Public Class TeacherCxjgList
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
 
-            SkyUserJWCLogin()
 
             ShowFpage()
             ShowURLLink()

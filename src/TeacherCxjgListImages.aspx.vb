@@ -23,8 +23,8 @@ Partial Public Class TeacherCxjgListImages
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
 
             ShowFpage()
             ShowGDIImages()

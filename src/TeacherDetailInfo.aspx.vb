@@ -23,10 +23,10 @@ Public Class TeacherDetailInfo : Inherits PriteTecSoft
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then '第一次加载
             '检查用户登录
             SkySQLErrorInit()
-            SkyUserJWCLogin()
             ShowFpage()
             SkyShowDefaultInfo()
         End If

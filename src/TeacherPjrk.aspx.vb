@@ -20,8 +20,8 @@ Public Class TeacherPjrk
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '在此处放置用户代码以初始化页面
         If Page.IsPostBack = False Then SkySQLErrorInit()
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             ShowFpage()
             SkyShowDefaultInfo()
         End If

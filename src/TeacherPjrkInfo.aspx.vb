@@ -23,8 +23,8 @@ Public Class TeacherPjrkInfo
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Page.IsPostBack = False Then SkySQLErrorInit()
         '在此处放置用户代码以初始化页面
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then
-            SkyUserJWCLogin()
             Call ShowFpage()
             Call GoUrlInfo()
             Call SkyShowDefaultInfo()

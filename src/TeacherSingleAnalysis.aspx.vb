@@ -30,10 +30,10 @@ Public Class TeacherSingleAnalysis : Inherits PriteTecSoft
             '检查用户登录
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then '第一次加载
 
             Session("SkyGoUrl") = Request.UrlReferrer.ToString
-            SkyUserJWCLogin()
             Call ShowFpage()
             Call GoUrlInfo()
 

@@ -40,9 +40,9 @@ Public Class TsCouserStudent
         End If
         ' Runs only on the first load, so a postback keeps the lists and their selections from
         ' view state instead of resetting them.
+        SkyUserJWCLogin()
         If Page.IsPostBack = False Then '是否第一次被加载
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
             BtnClose.Attributes.Add("onclick", "return SkyClose();") '直接关闭和返回按钮
             SkyInitDepart()
         End If

@@ -23,9 +23,9 @@ Public Class excel_score
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' 在此处放置初始化页的用户代码
         If Not Page.IsPostBack Then SkySQLErrorInit()
+        '判断登陆是否有效
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
-            '判断登陆是否有效
-            SkyUserJWCLogin()
             SkyInitTerm(DrpTerm)
             SkyInitDepartMent(DrpYx)
             BtnOk.Attributes.Add("onclick", "return SkyExcelStudent()")

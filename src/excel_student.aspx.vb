@@ -35,9 +35,9 @@ Public Class excel_student
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             '----------------------------------------
-            SkyUserJWCLogin()
             SkyInitDepart()
             BtnOk.Attributes.Add("onclick", "return SkyExcelStudent()")
             BtnExcelC.Attributes.Add("onclick", "return SkyExcelStudentOut()")

@@ -28,9 +28,9 @@ Partial Class report_Class
             SkySQLErrorInit()
         End If
 
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not IsPostBack Then  '如果不是第一次加载页面
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
 
             SkyShowDefaultInfo()

@@ -21,9 +21,9 @@ Partial Class report_ClassInfo
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not IsPostBack Then  '如果不是第一次加载页面
             SkySQLErrorInit()
-            SkyUserJWCLogin()
             SkyUserJwcNoUser()
             SkyShowDefaultInfo()
             ShowFpage()

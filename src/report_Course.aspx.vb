@@ -22,9 +22,9 @@ Partial Public Class report_Course
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
-            SkyUserJWCLogin()
             SkyUserJwcNoUser()
             SkyShowDefaultInfo()
             Call ShowFpage()

@@ -25,9 +25,9 @@ Partial Public Class report_Exam
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Not Page.IsPostBack Then
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             Call ShowFpage()
             SkyShowDefaultInfo()
             SkyInitDepart()

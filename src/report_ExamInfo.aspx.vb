@@ -20,9 +20,9 @@ Partial Public Class report_ExamInfo
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SkyUserJWCLogin()
         If Not Page.IsPostBack Then
             SkySQLErrorInit()
-            SkyUserJWCLogin()
             SkyUserJwcNoUser()
             SkyShowDefaultInfo()
             ShowFpage()

@@ -24,12 +24,12 @@ Public Class ScoreAdmin_HeightSearch
         If Page.IsPostBack = False Then
             SkySQLErrorInit()
         End If
+        SkyUserJWCLogin()
+        SkyUserJWCLoginAdmin()
         If Page.IsPostBack = False Then
             ' Access checks, paging and dropdown loading run only on first load; postbacks rely on
             ' view state.
             SkyJudgeSoftUserOK()
-            SkyUserJWCLogin()
-            SkyUserJWCLoginAdmin()
             ShowFpage()
             SkyInitDepart()
             '===================================================

@@ -38,8 +38,8 @@ Public Class StudentScore
 		If Not Page.IsPostBack Then
 			SkySQLErrorInit()
 		End If
+		SkyUserJWCLogin()
 		If Not Page.IsPostBack Then
-			SkyUserJWCLogin()
 			InitDrpInfo()
 			ShowFpage()
 		End If

@@ -35,8 +35,8 @@ Public Class studentScoreInfo
 		If Not Page.IsPostBack Then
 			SkySQLErrorInit()
 		End If
+		SkyUserJWCLogin()
 		If Not Page.IsPostBack Then
-			SkyUserJWCLogin()
 			ShowStudentScoreInfo()
 		End If
 	End Sub
