@@ -70,7 +70,7 @@ Public Class AdminUserTests
 
     <Fact>
     Public Sub BatchAddCreatesNumberedStudentsOfAClassOnlyOnce()
-        Dim Depart As String = NewDepart(1)
+        Dim Depart As String = NewDepart(2)
         Dim ClassID As String = Depart & "01"
         Dim Admin As SiteClient = Site.LoginAdmin()
         AutoStudents(Admin, Depart, ClassID, "1", "3")
@@ -84,6 +84,11 @@ Public Class AdminUserTests
         AutoStudents(Admin, Depart, ClassID, "4", "5")
         Assert.Contains("不能在使用此功能增加本班级", Admin.Html)
         Assert.Equal("3", Site.Sql("Select Count(*) From SkyStudent Where SkyClass='" & ClassID & "';"))
+
+        '序号超过 100、不从 1 开始：提示和班级记下的是实际增加的人数
+        AutoStudents(Admin, Depart, Depart & "02", "100", "101")
+        Assert.Contains("增加2个学生信息!\n成功数量:2人", Admin.Html)
+        Assert.Equal("2", Site.Sql("Select SkyAutoNum From SkyClass Where SkyCID='" & Depart & "02';"))
     End Sub
 
     <Fact>
@@ -195,6 +200,11 @@ Public Class AdminUserTests
         Assert.Equal(Depart & "0002|" & Depart & "0002|" & Depart & "|数学|硕士|2020-7-1", _
                      Site.Sql("Select UserPwd, UserName, SkyDepart, SkyClass, UserCS, UserIn From SkyTeacher Where UserID='" & Depart & "0002';"))
         Assert.Contains(Depart & "0001（教师）", Site.Login("2", Depart & "0001", Depart & "0001").Html)
+
+        '序号超过 1000、不从 1 开始
+        AutoTeachers(Admin, Depart, "1000", "1001")
+        Assert.Contains("增加2个教师信息!\n成功数量:2人", Admin.Html)
+        Assert.Equal("1", Site.Sql("Select Count(*) From SkyTeacher Where UserID='" & Depart & "1001';"))
     End Sub
 
     <Fact>

@@ -238,6 +238,12 @@ Public Class ExamBankTests
                    "TxtName", Name & "改", "TxtImages", "", "TxtValues", "甲" & vbCrLf & "乙", "AnswerChk$0", "A", "AnswerChk$1", "B", "BtnSave", "保存")
         Assert.Equal("修改试题信息成功!", Alert(Admin.Html))
         Assert.Equal(Name & "改|5|4|甲~乙|A~B", Site.Sql("Select DName, DGrade, DScore, DContext, DAnswer From SkyExamData Where ID=" & ID & ";"))
+        '登录已失效时提交的表单不保存
+        Dim Expired As New SiteClient(Site.BaseUrl) With {.Html = Html}
+        Expired.Post("/ExamDataInfo.aspx?ID=" & ID, "DrpType", "3", "DrpExamSort", Sort, "DrpExamPoint", Point, "DrpExamGrade", "5", "DrpExamScore", "4",
+                     "TxtName", Name & "失效", "TxtImages", "", "TxtValues", "甲" & vbCrLf & "乙", "AnswerChk$0", "A", "BtnSave", "保存")
+        Assert.Contains("/admin/skyLogin.aspx", Expired.Html)
+        Assert.Equal(Name & "改", Site.Sql("Select DName From SkyExamData Where ID=" & ID & ";"))
     End Sub
 
     <Fact>

@@ -72,6 +72,8 @@ Public Class ExamFlowTests
         Assert.Contains("<td>得分</td><td>20</td>", Html)
         Assert.Contains("<b>您答对的题的知识点有</b>:流程点" & U, Html)
         Dim LogID As String = Site.Sql("Select ID From SkyExamLog Where UserID='FS" & U & "' And PID=" & PaperID & ";")
+        '每类题一段对错记录，没有题的类型（第 3、5 类）为空
+        Assert.Equal("1_1__0", Site.Sql("Select LScoreTF From SkyExamLog Where ID=" & LogID & ";"))
 
         '学生：我的考试成绩、详细信息、试卷回顾
         Html = Student.Get("/StudentExamScore.aspx")
