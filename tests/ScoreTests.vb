@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
 
-'Scores (issue 6): the course list, score entry, analysis, ranking and its Excel export, the class
+'Scores: the course list, score entry, analysis, ranking and its Excel export, the class
 'score sheet, the charts, the advanced search with delete, and a student's own scores.
 'Departments, classes, students, teachers and courses come from other pages: they go in with Site.Sql,
 'with numeric codes as the site's own pages make them (the searches read them with CDbl). Course names
