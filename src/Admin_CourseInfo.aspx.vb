@@ -413,8 +413,8 @@ Public Class Admin_CourseInfo
 
                                 txt = SkyCourseNewInfo(sCodeClass(1))
 
-                                TeacherCourse = "<Font Color='#FF0000' title='课程名称:" & HtmlText(sCodeClass(2)) & "|课程编号:" & HtmlText(sCodeClass(1)) & "|开课教师:" & HtmlText(sCodeClass(3)) & HtmlText(txt) & "'>"
-                                TeacherCourse = TeacherCourse & HtmlText(SkyToolgetTopic(sCodeClass(2), 8)) & "</Font>"
+                                TeacherCourse = "<Font Color='#FF0000' title='" & HttpUtility.HtmlEncode("课程名称:" & sCodeClass(2) & "|课程编号:" & sCodeClass(1) & "|开课教师:" & sCodeClass(3) & txt) & "'>"
+                                TeacherCourse = TeacherCourse & HttpUtility.HtmlEncode(SkyToolgetTopic(sCodeClass(2), 8)) & "</Font>"
 
                                 ItemNum = ChkMain.Items(j).Text.ToString.Length
                                 If ItemNum = 3 Then
@@ -566,10 +566,6 @@ Public Class Admin_CourseInfo
         Return Value.Replace("'", "''")
     End Function
 
-    Private Function HtmlText(ByVal Value As String) As String
-        If Value Is Nothing Then Return ""
-        Return HttpUtility.HtmlEncode(Value).Replace("'", "&#39;")
-    End Function
     '/// <summary>
     '/// 开课
     '/// </summary>
