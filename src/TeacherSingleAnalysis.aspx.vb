@@ -33,7 +33,7 @@ Public Class TeacherSingleAnalysis : Inherits PriteTecSoft
         SkyUserJWCLogin()
         If Page.IsPostBack = False Then '第一次加载
 
-            Session("SkyGoUrl") = Request.UrlReferrer.ToString
+            Session("SkyGoUrl") = Convert.ToString(Request.UrlReferrer)
             Call ShowFpage()
             Call GoUrlInfo()
 

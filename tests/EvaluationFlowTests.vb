@@ -121,6 +121,9 @@ Public Class EvaluationFlowTests
         Assert.Contains("教学态度" & U, Admin.Html)
         Admin.PostBack("btnReturn")
         Assert.EndsWith("/TeacherCxjg.aspx", Admin.Url)
+        '没有来源页面（直接打开）也能显示
+        Admin.Get("/TeacherSingleAnalysis.aspx?cID=" & Course & "&cName=" & Course & "&sType=student")
+        Assert.Contains("投票人数:[2]人", Admin.Html)
     End Sub
 
 End Class
