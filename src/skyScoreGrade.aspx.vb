@@ -254,6 +254,7 @@ Public Class ScoreAdmin_HeightSearch
         Dim skydepartid As String
         skydepartid = DrpSearch.Items(DrpSearch.SelectedIndex).Value.Trim()
         Call InitClass(skydepartid)
+        Call InitCourse("0")
     End Sub
 
     '========================================================

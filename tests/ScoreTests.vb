@@ -385,6 +385,14 @@ Public Class ScoreTests
         Assert.Equal("0", Site.Sql("Select Count(*) From SkyScore Where ID=" & ID & ";"))
         Assert.Equal("1", Site.Sql("Select Count(*) From SkyExamPapers Where ID=" & ID & ";"))
         Assert.Equal("2", Site.Sql("Select Count(*) From SkyScore Where SkyCID='" & Code & "1';"))
+
+        '选了班级和课程后换院系，原班级的课程不再留在课程列表里
+        Dim Other As String = Seed(1)
+        Admin.Get("/skyScoreGrade.aspx")
+        Admin.Post("/skyScoreGrade.aspx", "DrpSearch", Code, "__EVENTTARGET", "DrpSearch", "__EVENTARGUMENT", "")
+        Admin.Post("/skyScoreGrade.aspx", "DrpSearch", Code, "DrpBj", Code, "__EVENTTARGET", "DrpBj", "__EVENTARGUMENT", "")
+        Admin.Post("/skyScoreGrade.aspx", "DrpSearch", Other, "DrpBj", Code, "DrpSkyCourse", Code & "1", "__EVENTTARGET", "DrpSearch", "__EVENTARGUMENT", "")
+        Assert.DoesNotContain("value=""" & Code & "1""", Admin.Html)
     End Sub
 
     <Fact>
