@@ -1476,7 +1476,7 @@ Public Class PriteTecSoft
             Str = ""
             For I = 0 To DS.Columns.Count - 1
                 If DS.Columns(I).ColumnName.ToLower = "InUserType".ToLower Then
-                    InUserType = CStr(DS.Rows(R)(I)).ToString
+                    InUserType = SkyToolDBNull(DS.Rows(R)(I)).ToString
                     If InUserType = "1" Then
                         InUserType = "学生"
                     Else
@@ -1485,7 +1485,7 @@ Public Class PriteTecSoft
                     Str = Str & InUserType + vbTab
                 Else
                     '写数据的每一个
-                    Str = Str & CStr(DS.Rows(R)(I)).ToString + vbTab
+                    Str = Str & SkyToolDBNull(DS.Rows(R)(I)).ToString + vbTab
                 End If
             Next
             SW.writeLine(Str)

@@ -318,6 +318,7 @@ Public Class EvaluationTests
         Assert.Contains("src=""data:image/png;base64,", Html)
         Assert.Contains("R2" & Course, Html)
 
+        Site.Sql("Update SkyTeacherCorse Set SkyIP=Null Where InUserID='R1" & Course & "';")
         Admin.Post("/TeacherCxjgListImages.aspx?a=" & Course, "BtnExcel", "导出")
         Assert.DoesNotContain("<html", Admin.Html)
         Assert.Contains(vbTab & Course & vbTab, Admin.Html)
